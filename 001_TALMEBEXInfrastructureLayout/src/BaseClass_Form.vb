@@ -3,7 +3,7 @@ Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.Infrastructure.Interface
 
 Public Class BaseClass_Form
-    Implements IUnitAccess
+    Implements IUnitAccess, IDisposable
 
 
     ''' <summary>

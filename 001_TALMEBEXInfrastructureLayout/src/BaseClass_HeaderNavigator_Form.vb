@@ -6,6 +6,8 @@ Imports TALMEBEX.Infrastructure.Control
 ''' rights to the navigator.
 ''' </summary>
 Public Class BaseClass_HeaderNavigator_Form
+    Protected _enableValidate As Boolean
+    Protected _anyError As Boolean
 
 #Region "Constructor"
     Public Sub New()
@@ -116,7 +118,7 @@ Public Class BaseClass_HeaderNavigator_Form
 
     End Sub
     Protected Overrides Sub SetSecurity()
-        baseNavigatorUserControl.SetSecurity(_canAdd, _canEdit, _canDelete)
+        baseNavigatorUserControl.SetSecurity(CanAdd, CanEdit, CanDelete)
     End Sub
     Protected Overridable Sub OnEditItemClick()
         ' Focus on the txtFocus Control prior to setting the control as not "ReadOnly"

@@ -7,6 +7,7 @@ Imports TALMEBEX.Infrastructure.Control
 ''' </summary>
 Public Class BaseClass_Navigator_Form
     Inherits BaseClass_Form
+    Protected _enableValidate As Boolean
 
 #Region " Constructors "
 
@@ -157,7 +158,7 @@ Public Class BaseClass_Navigator_Form
     Protected Overrides Sub SetSecurity()
         ' Only the add, edit and delete flags reach the navigator. Derived forms call this before
         ' OverrideSecurity so that their changes win.
-        baseNavigatorUserControl.SetSecurity(_canAdd, _canEdit, _canDelete)
+        baseNavigatorUserControl.SetSecurity(CanAdd, CanEdit, CanDelete)
     End Sub
 
     ''' <summary>

@@ -92,4 +92,7 @@ Public Class ChangeClinic
 
     Public Sub BindApplicationSettingsData() Implements ILoginView.BindApplicationSettingsData
     End Sub
+    Public Property LoginAgain As Boolean Implements ILoginView.LoginAgain
+    Public Property LoginWithSSO As Boolean Implements ILoginView.LoginWithSSO
+    Public Property UserName As String Implements ILoginView.UserName
 End Class

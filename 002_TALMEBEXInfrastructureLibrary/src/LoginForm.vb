@@ -682,7 +682,7 @@ Public Class LoginForm
         Return returnValue
     End Function
 
-    Public Sub SetForLoginAgain(ByVal userId As String, ByVal clinicId As Guid)
+    Public Sub SetForLoginAgain(ByVal userId As String, ByVal clinicId As Guid) Implements ILoginView.SetForLoginAgain
 
         txtUserID.ReadOnly = True
         txtUserID.TabStop = False
@@ -749,7 +749,7 @@ Public Class LoginForm
     End Sub
 
 #End Region
-    Public Sub ShowMessage(ByVal message As String)
+    Public Sub ShowMessage(ByVal message As String) Implements ILoginView.ShowMessage
         If _loginWithSSO Then
             lblMessage.Text = message
         Else

@@ -75,4 +75,7 @@ Public Class LoginView
 
 
     
+    Public Property LoginAgain As Boolean Implements ILoginView.LoginAgain
+    Public Property LoginWithSSO As Boolean Implements ILoginView.LoginWithSSO
+    Public Property UserName As String Implements ILoginView.UserName
 End Class

@@ -27,6 +27,7 @@ Public Class LoginViewPresenter
     Private _authenticationService As AuthenticationService
     Private _loginEntity As cLoginDatasetEntity
     Private _securityService As ISecurityProxyService
+    Private _translator As IEntityTranslatorService
     ''' <summary>
     ''' Holds "DBBackupTimeout" and "maxconnection" and is cleared on every read of the sync config
     ''' file.
@@ -114,7 +115,7 @@ Public Class LoginViewPresenter
     End Sub
 
     Public Sub UnlockTheMouse()
-        UnlockTheMouse()
+        UnLockMouse()
     End Sub
 
 

@@ -59,6 +59,40 @@ Public Class EventArgs(Of T)
 End Class
 
 ''' <summary>
+''' Carries two values of independent types; T and K map to First and Second.
+''' </summary>
+Public Class EventArgs(Of T, K)
+    Inherits System.EventArgs
+
+    Public Sub New(ByVal first As T, ByVal second As K)
+        Me._first = first
+        Me._second = second
+    End Sub
+
+    Private _first As T
+    Private _second As K
+
+    Public Property First() As T
+        Get
+            Return Me._first
+        End Get
+        Set(ByVal Value As T)
+            Me._first = Value
+        End Set
+    End Property
+
+    Public Property Second() As K
+        Get
+            Return Me._second
+        End Get
+        Set(ByVal Value As K)
+            Me._second = Value
+        End Set
+    End Property
+
+End Class
+
+''' <summary>
 ''' Carries three values of independent types; T, K and V map to First, Second and Third in that
 ''' order. There is no parameterless constructor, so every value must be supplied at creation,
 ''' though the properties stay writable afterwards.

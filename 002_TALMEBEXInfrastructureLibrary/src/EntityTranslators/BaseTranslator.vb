@@ -11,6 +11,7 @@ Namespace EntityTranslators
 	''' methods.
 	''' </summary>
 	Public MustInherit Class BaseTranslator
+		Implements IEntityTranslator
 
 		''' <summary>
 		''' Initializes an instance of the BaseTranslator class.
@@ -29,7 +30,7 @@ Namespace EntityTranslators
 		''' <typeparam name="TSource">
 		''' The entity type to convert from.
 		''' </typeparam>
-		Public Function CanTranslate(Of TTarget, TSource)() As Boolean
+		Public Function CanTranslate(Of TTarget, TSource)() As Boolean Implements IEntityTranslator.CanTranslate
 			' TTarget comes first, matching the order of the non-generic overload. Swapping the
 			' type arguments asks about the reverse direction.
 			Return Me.CanTranslate(GetType(TTarget), GetType(TSource))
@@ -53,7 +54,7 @@ Namespace EntityTranslators
 		''' <exception cref="EntityTranslatorException">
 		''' This translator does not support the conversion.
 		''' </exception>
-		Public Function Translate(Of TTarget)(ByVal service As IEntityTranslatorService, ByVal source As Object) As TTarget
+		Public Function Translate(Of TTarget)(ByVal service As IEntityTranslatorService, ByVal source As Object) As TTarget Implements IEntityTranslator.Translate
 			' The untyped result is converted with CType. A translator that returns some other
 			' type raises InvalidCastException here, not EntityTranslatorException.
 			Return CType(Me.Translate(service, GetType(TTarget), source), TTarget)
@@ -72,7 +73,7 @@ Namespace EntityTranslators
 		''' <returns>
 		''' true if this translator supports the conversion; false otherwise.
 		''' </returns>
-		Public MustOverride Function CanTranslate(ByVal targetType As Type, ByVal sourceType As Type) As Boolean
+		Public MustOverride Function CanTranslate(ByVal targetType As Type, ByVal sourceType As Type) As Boolean Implements IEntityTranslator.CanTranslate
 
 		''' <summary>
 		''' Translates the value to the specified target type.
@@ -92,7 +93,7 @@ Namespace EntityTranslators
 		''' <exception cref="EntityTranslatorException">
 		''' This translator does not support the conversion.
 		''' </exception>
-		Public MustOverride Function Translate(ByVal service As IEntityTranslatorService, ByVal targetType As Type, ByVal source As Object) As Object
+		Public MustOverride Function Translate(ByVal service As IEntityTranslatorService, ByVal targetType As Type, ByVal source As Object) As Object Implements IEntityTranslator.Translate
 
 	End Class
 End Namespace
