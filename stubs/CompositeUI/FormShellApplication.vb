@@ -40,11 +40,14 @@ Namespace Microsoft.Practices.CompositeUI.WinForms
         Protected Overridable Sub AfterShellCreated()
         End Sub
 
-        Public Sub Run()
-            Application.EnableVisualStyles()
+        Public Sub New()
             _rootWorkItem = New TWorkItem()
             Builder.BuildUp(_rootWorkItem, _rootWorkItem, Nothing)
             _rootWorkItem.OnBuiltUp("RootWorkItem")
+        End Sub
+
+        Public Sub Run()
+            Application.EnableVisualStyles()
             AddServices()
             Dim authentication = _rootWorkItem.Services.Get(Of IAuthenticationService)()
             If authentication IsNot Nothing Then authentication.Authenticate()
