@@ -70,7 +70,7 @@ Public Class BaseClass_Form
             Return _canEdit
         End Get
         Set(ByVal value As Boolean)
-            _canEdit = False
+            _canEdit = value
         End Set
     End Property
     Property CanView() As Boolean Implements IUnitAccess.CanView

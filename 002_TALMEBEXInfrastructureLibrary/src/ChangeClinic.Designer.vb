@@ -48,7 +48,6 @@ Partial Class ChangeClinic
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Enabled = False
         Me.btnOK.Location = New System.Drawing.Point(204, 232)
         Me.btnOK.Name = "btnOK"

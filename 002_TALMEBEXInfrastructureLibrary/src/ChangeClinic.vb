@@ -48,10 +48,10 @@ Public Class ChangeClinic
     End Sub
 
     Private Sub OnOkClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-        If Not _presenter.SaveUserApplicationSettings(CType(lstClinics.SelectedItem, cStaffClinics), True) Then
-            ' Clearing DialogResult keeps the dialog open when the save fails, because btnOK would
-            ' otherwise close it with OK.
-            Me.DialogResult = Windows.Forms.DialogResult.None
+        ' btnOK carries no DialogResult (Mono closes the dialog before Click runs), so the dialog
+        ' stays open when the save fails and closes with OK only when it succeeds.
+        If _presenter.SaveUserApplicationSettings(CType(lstClinics.SelectedItem, cStaffClinics), True) Then
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 
