@@ -130,7 +130,6 @@ Partial Class LoginForm
         '
         'btnLogon
         '
-        Me.btnLogon.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnLogon.Enabled = False
         Me.btnLogon.Location = New System.Drawing.Point(3, 3)
         Me.btnLogon.Name = "btnLogon"

@@ -404,9 +404,10 @@ Public Class LoginForm
         'handles SSO window login
         If _loginWithSSO Then
             clinic = cboClinicList.SelectedItem
-            ' btnLogon carries DialogResult.OK, so the click closes the form unless a failure path
-            ' resets DialogResult to None, as every path below does.
+            ' btnLogon carries no DialogResult (Mono closes the dialog before Click runs), so only a
+            ' success sets OK and closes the form; every failure path keeps DialogResult None.
             If _presenter.SaveUserApplicationSettings(txtUserID.Text.Trim, "P@ssword123", clinic, _connected OrElse chkConnect.Checked) Then
+                Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Visible = False
                 Application.DoEvents()
             Else
@@ -465,6 +466,7 @@ Public Class LoginForm
                         If _presenter.SaveUserApplicationSettings(txtUserID.Text.Trim, password, clinicList, _connected OrElse chkConnect.Checked) Then
                             ' The form is hidden right away; DoEvents lets the hide be processed
                             ' before closing proceeds.
+                            Me.DialogResult = Windows.Forms.DialogResult.OK
                             Me.Visible = False
                             Application.DoEvents()
                         Else

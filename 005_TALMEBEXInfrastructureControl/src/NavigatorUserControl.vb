@@ -12,16 +12,22 @@ Imports TALMEBEX.Infrastructure.Interface
 Public Class NavigatorUserControl
     Inherits UserControl
 
+    ' The parts are of own types: the forms' MakeReadOnly matches exact type names (Button,
+    ' ComboBox, TextBox) and would otherwise switch the navigator's own buttons and boxes.
+    Private Class NavButton : Inherits Button : End Class
+    Private Class NavComboBox : Inherits ComboBox : End Class
+    Private Class NavTextBox : Inherits TextBox : End Class
+
     Private ReadOnly pnlButtons As New FlowLayoutPanel()
     Private ReadOnly lblNavigator As New Label()
-    Private ReadOnly btnMovePrevious As New Button()
-    Private ReadOnly cboNavigator As New ComboBox()
-    Private ReadOnly btnMoveNext As New Button()
-    Private ReadOnly btnAddNew As New Button()
-    Private ReadOnly btnEdit As New Button()
-    Private ReadOnly btnDelete As New Button()
+    Private ReadOnly btnMovePrevious As New NavButton()
+    Private ReadOnly cboNavigator As New NavComboBox()
+    Private ReadOnly btnMoveNext As New NavButton()
+    Private ReadOnly btnAddNew As New NavButton()
+    Private ReadOnly btnEdit As New NavButton()
+    Private ReadOnly btnDelete As New NavButton()
     Private ReadOnly lblDate As New Label()
-    Private ReadOnly txtDate As New TextBox()
+    Private ReadOnly txtDate As New NavTextBox()
     Private ReadOnly lblPen As New Label()
 
     Private _bindingSource As System.Windows.Forms.BindingSource

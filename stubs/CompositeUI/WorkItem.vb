@@ -178,7 +178,8 @@ Namespace Microsoft.Practices.CompositeUI
 
         Private Function FindId(item As Object) As String
             For Each pair In _items
-                If ReferenceEquals(pair.Value, item) Then Return pair.Key
+                ' A boxed value (a Guid id) reaches here as a copy of the box: it is found by value.
+                If ReferenceEquals(pair.Value, item) OrElse (item IsNot Nothing AndAlso item.GetType().IsValueType AndAlso item.Equals(pair.Value)) Then Return pair.Key
             Next
             Return Nothing
         End Function

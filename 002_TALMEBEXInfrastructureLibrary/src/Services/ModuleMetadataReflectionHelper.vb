@@ -25,7 +25,7 @@ Public Class ModuleMetadataReflectionHelper
 
     Public Shared Function GetModuleDependencies(ByVal assemblyFileName As String) As IList(Of String)
         Try
-            Return GetModuleDependencies(Assembly.LoadFile(assemblyFileName))
+            Return GetModuleDependencies(Assembly.LoadFile(Path.GetFullPath(assemblyFileName)))
         Catch
             Return New List(Of String)()
         End Try
