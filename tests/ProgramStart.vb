@@ -20,6 +20,18 @@ Friend Class ProgramStart
     End Function
 
     ''' <summary>
+    ''' A later start of the program: its caches are loaded again from isolated storage, as a new
+    ''' process finds them (not flushed), and the root work item gets the start's services.
+    ''' </summary>
+    Public Shared Function NextStart() As WorkItem
+        Dim managers = CType(GetType(CacheFactory).GetField("_managers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), IDictionary)
+        managers.Clear()
+        Dim program As New ProgramStart()
+        program.AddServices()
+        Return program.RootWorkItem
+    End Function
+
+    ''' <summary>
     ''' The main window after the modules loaded (no logon): ShellLayoutView in LayoutWorkspace.
     ''' </summary>
     Public Shared Function MainWindow(ByRef root As WorkItem) As ShellForm

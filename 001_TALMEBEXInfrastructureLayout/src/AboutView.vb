@@ -63,6 +63,9 @@ Public Class AboutView
     End Sub
 
     Private Sub ButtonClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClose.Click
+        ' Closed before it is disposed: no workspace holds this dialog, and only closing it
+        ' enables the main window again (Mono).
+        Me.Close()
         _presenter.OnCloseView()
     End Sub
 

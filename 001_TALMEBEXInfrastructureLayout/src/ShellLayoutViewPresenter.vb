@@ -1246,6 +1246,7 @@ Partial Public Class ShellLayoutViewPresenter
             RaiseEvent CardChangePINOnline(sender, e)
         End If
     End Sub
+    <CommandHandler("Reset Card Reader")> _
     Private Sub OnCardReset(ByVal sender As Object, ByVal e As EventArgs)
         Dim MethodServiceInstance As SystemParameterController.Interface.Services.ISystemParameterService = WorkItem.Services.Get(Of SystemParameterController.Interface.Services.ISystemParameterService)()
         Dim SystemName As SystemParameterController.Interface.BusinessEntities.cSystemParameter = MethodServiceInstance.GetSystemParameter("System.SystemName")

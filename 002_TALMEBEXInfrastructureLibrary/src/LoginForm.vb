@@ -390,6 +390,8 @@ Public Class LoginForm
             Me.CenterToScreen()
             txtNewPassword.Text = String.Empty
             txtConfirmNewPassword.Text = String.Empty
+            txtUserID.Enabled = True
+            txtPassword.Enabled = True
             EnableLoginButton(True)
 
             ShowMessage("Ready")
@@ -589,7 +591,9 @@ Public Class LoginForm
 
 #Region " Public Methods "
     Public Sub AdjustChangePasswordPanel() Implements ILoginView.AdjustChangePasswordPanel
-        If llbChangePassword.Enabled Then
+        ' ResetLogin closes an open change-password panel; a closed one stays closed, since
+        ' opening it would disable the user ID and password boxes with nothing to close it.
+        If pnlChangePassword.Visible Then
             PullChangePasswordPanelUpDown()
         End If
     End Sub

@@ -19,6 +19,9 @@ Public Class ShellApplication
 
     <STAThread()>
     Public Shared Sub Main()
+        ' An exception a window's event leaves unhandled is reported and the program goes on, as
+        ' under .NET (Mono would end the program), e.g. User Help when the help file cannot open.
+        AddHandler Application.ThreadException, Sub(sender, e) If New ThreadExceptionDialog(e.Exception).ShowDialog() = DialogResult.Abort Then Application.Exit()
         Call New ShellApplication().Run()
     End Sub
 

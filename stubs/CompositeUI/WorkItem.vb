@@ -141,6 +141,7 @@ Namespace Microsoft.Practices.CompositeUI
 
         Private ReadOnly _owner As WorkItem
         Private ReadOnly _items As New Dictionary(Of String, Object)()
+        Private _lastRead As String
 
         Friend Sub New(owner As WorkItem)
             _owner = owner
@@ -161,6 +162,7 @@ Namespace Microsoft.Practices.CompositeUI
         Public Function [Get](id As String) As Object
             Dim value As Object = Nothing
             If id IsNot Nothing Then _items.TryGetValue(id, value)
+            _lastRead = id
             Return value
         End Function
 
@@ -177,9 +179,12 @@ Namespace Microsoft.Practices.CompositeUI
         End Function
 
         Private Function FindId(item As Object) As String
+            ' A boxed value reaches here as a copy of the box (Items.Remove(Items("Connected"))): it is
+            ' found by value, under the id it was last read by when several ids hold that value.
+            Dim byValue As Boolean = item IsNot Nothing AndAlso item.GetType().IsValueType
+            If byValue AndAlso _lastRead IsNot Nothing AndAlso _items.ContainsKey(_lastRead) AndAlso item.Equals(_items(_lastRead)) Then Return _lastRead
             For Each pair In _items
-                ' A boxed value (a Guid id) reaches here as a copy of the box: it is found by value.
-                If ReferenceEquals(pair.Value, item) OrElse (item IsNot Nothing AndAlso item.GetType().IsValueType AndAlso item.Equals(pair.Value)) Then Return pair.Key
+                If ReferenceEquals(pair.Value, item) OrElse (byValue AndAlso item.Equals(pair.Value)) Then Return pair.Key
             Next
             Return Nothing
         End Function
