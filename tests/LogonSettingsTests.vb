@@ -106,6 +106,28 @@ Public Class LogonSettingsTests
     End Sub
 
     ''' <summary>
+    ''' J4: Restore asks first and, with no SQL Server here, ends in its error message with the
+    ''' mouse it locked released again.
+    ''' </summary>
+    <Fact()>
+    Public Sub RestoreWithoutSqlServerEndsInItsError()
+        Dim root = ProgramStart.Services()
+        Dim listener = root.Items.AddNew(Of PresenterTopicListener)()
+        listener.Log = New List(Of String)
+        Dim dialog As New LogonDialog()
+        Dim status As String = ""
+        dialog.Logon(root, AddressOf LogonDialog.Activate,
+            Sub(f)
+                LogonDialog.Click(ProgramStart.Field(Of PictureBox)(f, "picAppSettings"))
+                ProgramStart.Field(Of Button)(f, "btnRestore").PerformClick()
+                status = LogonDialog.Status(f)
+            End Sub)
+        Assert.Contains("Do you really want to restore the database?", dialog.Boxes.Single())
+        Assert.DoesNotContain(status, {"", "Restoring Local WIC Database...", "Restore is done", "Local WIC DB file does not exist to backup"})
+        Assert.Equal({"LockMouse", "UnlockMouse"}, listener.Log)
+    End Sub
+
+    ''' <summary>
     ''' J4: the TALMEBEX... and ...Entities connection strings of the program's config get the
     ''' server and, for a synchronized agency, the generated agency or clinic database login.
     ''' </summary>
