@@ -76,13 +76,6 @@ Namespace Microsoft.Practices.CompositeUI.Commands
             ApplyStatus(invoker)
         End Sub
 
-        Public Sub RemoveInvoker(invoker As Object, eventName As String)
-            For Each inv In _invokers.Where(Function(i) i.Item1 Is invoker AndAlso i.Item2.Name = eventName).ToArray()
-                inv.Item2.RemoveEventHandler(invoker, inv.Item3)
-                _invokers.Remove(inv)
-            Next
-        End Sub
-
         Private Sub ApplyStatus(invoker As Object)
             Dim enabled = _status = CommandStatus.Enabled
             Dim shown = _status <> CommandStatus.Unavailable

@@ -252,12 +252,6 @@ Namespace Microsoft.Practices.CompositeUI.WinForms
             _owner = owner
         End Sub
 
-        Public ReadOnly Property OwnerWindow As IWin32Window
-            Get
-                Return _owner
-            End Get
-        End Property
-
         Public ReadOnly Property SmartParts As ReadOnlyCollection(Of Object) Implements IWorkspace.SmartParts
             Get
                 Return _parts.AsReadOnly()
