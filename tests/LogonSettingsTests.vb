@@ -57,6 +57,17 @@ Public Class LogonSettingsTests
             String.Join(",", agencies) & " restore " & ProgramStart.Field(Of Button)(form, "btnRestore").Enabled
     End Function
 
+    ''' <summary>Whether the picture box's image can be seen: its top left pixel stands on the screen.</summary>
+    Private Shared Function OnScreen(ByVal box As PictureBox) As Boolean
+        box.Refresh()
+        Using shot As New Bitmap(1, 1)
+            Using screen = Graphics.FromImage(shot)
+                screen.CopyFromScreen(box.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+            End Using
+            Return shot.GetPixel(0, 0) = CType(box.Image, Bitmap).GetPixel(0, 0)
+        End Using
+    End Function
+
     ''' <summary>
     ''' J4: the settings icon opens the panel bound to the settings, the user's agencies and the
     ''' sync client file; Save stores disconnected settings in the AppSettings cache, writes the
@@ -68,10 +79,14 @@ Public Class LogonSettingsTests
         Dim root = ProgramStart.Services()
         LogonDialog.LogOn(root, "demo", "Demo@123", "1-101")
         Dim seen As New List(Of String)
+        Dim icons As New List(Of Boolean)
         Call New LogonDialog().Logon(root, AddressOf LogonDialog.Activate,
             Sub(f)
                 LogonDialog.Enter(f, "demo", "Demo@123")
+                icons.Add(OnScreen(ProgramStart.Field(Of PictureBox)(f, "picAppSettings")))
                 LogonDialog.Click(ProgramStart.Field(Of PictureBox)(f, "picAppSettings"))
+                icons.Add(OnScreen(ProgramStart.Field(Of PictureBox)(f, "picSave")))
+                icons.Add(OnScreen(ProgramStart.Field(Of PictureBox)(f, "picExit")))
                 seen.Add(f.Width & " " & Panel(f))
                 ProgramStart.Field(Of RadioButton)(f, "rdoDisconnected").Checked = True
                 ProgramStart.Field(Of TextBox)(f, "txtDisconnectedServer").Text = "LOCALPC"
@@ -89,6 +104,7 @@ Public Class LogonSettingsTests
                 LogonDialog.Click(ProgramStart.Field(Of PictureBox)(f, "picExit"))
             End Sub)
 
+        Assert.Equal({True, True, True}, icons)
         Assert.Equal({"1000 300/12 True [] ,North Valley WIC,Coastal WIC restore True", "0,102",
                       "500 Use Central Server via the Internet False True"}, seen)
         Dim settings = CType(CacheFactory.GetCacheManager("AppSettings").GetData("Data"), cApplicationSettings)
