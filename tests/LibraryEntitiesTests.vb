@@ -53,7 +53,7 @@ Public Class LibraryEntitiesTests
     ''' J19: login data from the security service becomes client entities (arrays element by
     ''' element, roles inside clinics) through the start's EntityTranslatorService and goes back
     ''' with its change flags; an active session goes to the service stamped new and comes back
-    ''' as loaded.
+    ''' as loaded; a translator built with a session id sends that id.
     ''' </summary>
     <Fact()>
     Public Sub TranslatorServiceCarriesLoginDataAndSessionsBothWays()
@@ -73,6 +73,8 @@ Public Class LibraryEntitiesTests
         Assert.Equal("Renamed", back.StaffClinicsList(1).Name)
         Assert.Equal(login.cStaffClinicsList(0).cStaffRolesList.Count, back.StaffClinicsList(0).StaffRolesList.Length)
         Assert.Empty(back.StaffClinicsDeletedList)
+        Dim sessionId = Guid.NewGuid()
+        Assert.Equal(sessionId, New LoginDatasetTranslator(sessionId).Translate(Of Srv.LoginDatasetEntity)(translator, login).SessionID)
 
         translator.RegisterEntityTranslator(New ActiveSessionDatasetTranslator())
         translator.RegisterEntityTranslator(New ActiveSessionTranslator())
@@ -86,6 +88,7 @@ Public Class LibraryEntitiesTests
         Dim received = translator.Translate(Of cActiveSessionDatasetEntity)(sent)
         Assert.Equal(sessions.cActiveSessionList(0).ID, received.cActiveSessionList.Single().ID)
         Assert.False(received.CheckIfSaveNeeded())
+        Assert.Equal(sessionId, New ActiveSessionDatasetTranslator(sessionId).Translate(Of Srv.ActiveSessionDatasetEntity)(translator, sessions).SessionID)
     End Sub
 
     ''' <summary>
@@ -208,9 +211,10 @@ Public Class LibraryEntitiesTests
         Assert.Equal(changed, person.AreDefaultsChanged)
     End Sub
 
-    ''' <summary>BMI from inches and pounds, rounded to one decimal; a zero height or weight gives 0.</summary>
+    ''' <summary>BMI from inches and pounds, rounded to one decimal (halves up); a zero height or weight gives 0.</summary>
     <Theory()>
     <InlineData(60, 100, "19.5")>
+    <InlineData(61, 104, "19.7")>
     <InlineData(64, 132, "22.7")>
     <InlineData(0, 100, "0")>
     <InlineData(60, 0, "0")>
@@ -342,6 +346,7 @@ Public Class LibraryEntitiesTests
         Assert.False(#3/5/2024 10:15:30 AM#.CompareDateTime(#3/5/2024 10:15:31 AM#))
         Assert.Equal(New Date(2024, 3, 5), "2024-03-05T23:30:00-05:00".ToDateFromDTOWithoutOffset().Value)
         Assert.Equal(Date.MinValue, " ".ToDateFromDTOWithoutOffset().Value)
+        Assert.Equal(Date.MinValue, WICExtensions.ToDateFromDTOWithoutOffset(DBNull.Value).Value)
     End Sub
 
     ''' <summary>PropertyComparer sorts by the named property; missing values go last ascending, first descending.</summary>

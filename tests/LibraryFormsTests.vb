@@ -189,7 +189,7 @@ Public Class LibraryFormsTests
             dateBox.Text = New Date(2024, 3, 5).ToShortDateString()
             GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dateBox, {New KeyEventArgs(Keys.Enter)})
 
-            Assert.Equal("override,next,override,previous,edit,delete,override,adding,add,date 2024-03-05", String.Join(",", CType(form.Log, List(Of String))))
+            Assert.Equal("override,override,next,override,previous,edit,delete,override,adding,add,date 2024-03-05", String.Join(",", CType(form.Log, List(Of String))))
         Finally
             shellForm.Close()
         End Try
@@ -216,7 +216,7 @@ Public Class LibraryFormsTests
 
     ''' <summary>
     ''' Every base form reads a field's accepted type from the form's WICExtender and, once shown,
-    ''' shows ampersands in labels (nested ones too) as typed.
+    ''' shows ampersands in labels (nested ones too) as typed; it raises Shown and FormClosing.
     ''' </summary>
     <Theory()>
     <InlineData(GetType(TestPlainForm))>
@@ -228,11 +228,20 @@ Public Class LibraryFormsTests
         Using form As Form = CType(Activator.CreateInstance(formType), Form)
             Dim fields As BaseFormFields = CObj(form).Fields
             Assert.True(fields.Caption.UseMnemonic)
+            Dim raised As New List(Of String)
+            AddHandler form.Shown, Sub() raised.Add("Shown")
+            AddHandler form.FormClosing, Sub() raised.Add("FormClosing")
             form.Show()
             Application.DoEvents()
             Assert.False(fields.Caption.UseMnemonic)
             Assert.Equal(AcceptedType.Integer, CObj(form).GetAcceptedType(fields.Amount))
             Assert.Equal(AcceptedType.WeakString, CObj(form).GetAcceptedType(fields.Choice))
+            If TypeOf form Is TestPopup Then
+                Dim strip = ProgramStart.Field(Of StatusStrip)(form, "barBaseStatus")
+                Assert.InRange(CType(form, TestPopup).lblBaseStatus.Bounds.Right, 0, strip.DisplayRectangle.Right)
+            End If
+            form.Close()
+            Assert.Equal({"Shown", "FormClosing"}, raised)
         End Using
     End Sub
 

@@ -26,6 +26,7 @@ End Class
 Public Class AmountPresenter
     Inherits Presenter(Of AmountView)
     Public ReadOnly Log As New List(Of String)
+    Public SaveFails As Boolean
 
     Public Sub Run(ByVal action As String)
         Select Case action
@@ -59,6 +60,7 @@ Public Class AmountPresenter
 
     Protected Overrides Function Save() As Boolean
         Log.Add("Save")
+        If SaveFails Then Throw New InvalidOperationException("Save failed")
         Return True
     End Function
 
@@ -149,9 +151,9 @@ Public Class LibraryPresenterTests
 
     ''' <summary>
     ''' J15: the Save task lands on the shell's toolbar and File menu (Ctrl+S); either runs the save
-    ''' sequence; DenyWriteAccess greys both; its removal takes both away; the deltas item calls the
-    ''' presenter; the message board and mouse topics reach subscribers; CloseView takes the view
-    ''' out of its workspace.
+    ''' sequence, which a failing save still ends; DenyWriteAccess greys both; its removal takes
+    ''' both away; the deltas item calls the presenter; the message board and mouse topics reach
+    ''' subscribers; CloseView takes the view out of its workspace.
     ''' </summary>
     <Fact()>
     Public Sub PresenterSaveTaskAndTopicsReachTheShell()
@@ -175,6 +177,11 @@ Public Class LibraryPresenterTests
             Dim handled = GetType(Form).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(shell.ParentForm, args)
             Assert.True(CBool(handled))
             Assert.Equal(sequence, String.Join(",", presenter.Log))
+            presenter.Log.Clear()
+            presenter.SaveFails = True
+            Assert.Throws(Of InvalidOperationException)(Sub() button.PerformClick())
+            Assert.Equal(sequence.Replace("True", "False"), String.Join(",", presenter.Log))
+            presenter.SaveFails = False
 
             presenter.Run("Deny")
             Assert.False(button.Enabled)
@@ -233,16 +240,20 @@ Public Class LibraryPresenterTests
         End Try
     End Sub
 
-    ''' <summary>EditPaste() checks the text against the type of the property the field is bound to.</summary>
+    ''' <summary>
+    ''' EditPaste() checks the text against the type of the property the field is bound to; with
+    ''' no field focused nothing is pasted.
+    ''' </summary>
     <Theory()>
-    <InlineData("abc", "7")>
-    <InlineData("42", "427")>
-    Public Sub PresenterPastesIntoABoundFieldOnlyTextOfThePropertyType(ByVal text As String, ByVal result As String)
+    <InlineData("abc", "7", True)>
+    <InlineData("42", "427", True)>
+    <InlineData("42", "7", False)>
+    Public Sub PresenterPastesIntoABoundFieldOnlyTextOfThePropertyType(ByVal text As String, ByVal result As String, ByVal focused As Boolean)
         Dim root As WorkItem = Nothing
         Dim shell = MainWindow(root)
         Try
             Dim presenter = ModulePresenter(root)
-            presenter.View.ActiveControl = presenter.View.Amount
+            presenter.View.ActiveControl = If(focused, presenter.View.Amount, Nothing)
             presenter.View.Amount.Select(0, 0)
             Clipboard.SetText(text)
             presenter.PasteChecked()

@@ -50,15 +50,17 @@ Public Class LogonPasswordTests
 
     ''' <summary>
     ''' J3: an expired password opens the panel and logs on with a new one; without the password
-    ''' rules from the start it sends the user to the help desk instead.
+    ''' rules from the start it sends the user to the help desk instead; without a clinic to log on
+    ''' to the password is left as it is.
     ''' </summary>
     <Theory()>
-    <InlineData(True, "True Password is expired. Please enter New Password and Confirm New Password", DialogResult.OK)>
-    <InlineData(False, "False Password is expired and cannot be reset by you. Please contact Help Desk.", DialogResult.Abort)>
-    Public Sub ExpiredPasswordOpensThePanel(ByVal rules As Boolean, ByVal expected As String, ByVal expectedResult As DialogResult)
+    <InlineData(True, True, "True Password is expired. Please enter New Password and Confirm New Password", DialogResult.OK)>
+    <InlineData(False, True, "False Password is expired and cannot be reset by you. Please contact Help Desk.", DialogResult.Abort)>
+    <InlineData(True, False, "True Password is expired. Please enter New Password and Confirm New Password", DialogResult.Abort)>
+    Public Sub ExpiredPasswordOpensThePanel(ByVal rules As Boolean, ByVal clinic As Boolean, ByVal expected As String, ByVal expectedResult As DialogResult)
         Dim root = ProgramStart.Services()
         If Not rules Then CacheFactory.GetCacheManager("PasswordParams").Flush()
-        Dim security = LogonDialog.Security(root)
+        Dim security = LogonDialog.Security(root, Sub(d) If Not clinic Then LogonDialog.User(d, "expired").<Clinic>.Single().@Status = "I")
         Dim seen As String = ""
         Dim result = New LogonDialog().Logon(root, AddressOf LogonDialog.Activate,
             Sub(f)
@@ -70,7 +72,7 @@ Public Class LogonPasswordTests
 
         Assert.Equal(expected, seen)
         Assert.Equal(expectedResult, result)
-        Assert.Equal(rules, security.LogonUser("expired", "Expired@2", True) > 0)
+        Assert.Equal(rules AndAlso clinic, security.LogonUser("expired", "Expired@2", True) > 0)
     End Sub
 
     ''' <summary>J3: the strength rules read from the PasswordParams cache the start fills.</summary>

@@ -144,14 +144,17 @@ Public Class LogonSettingsTests
     End Sub
 
     ''' <summary>
-    ''' J4: the TALMEBEX... and ...Entities connection strings of the program's config get the
-    ''' server and, for a synchronized agency, the generated agency or clinic database login.
+    ''' J4: the TALMEBEX... and ...Entities connection strings of the program's config (its data
+    ''' source with or without a named instance) get the server and, for a synchronized agency, the
+    ''' generated agency or clinic database login.
     ''' </summary>
     <Theory()>
-    <InlineData("LOCALPC", 1, 102, "Data Source=LOCALPC\sqlexpress;Initial Catalog=WIC;user id=SA;password={0}")>
-    <InlineData("", 2, 0, "Data Source=.\sqlexpress;Initial Catalog=WIC;user id=SA;password={0}")>
-    <InlineData("NDT-HARBOR", 0, 0, "Data Source=NDT-HARBOR\sqlexpress;Initial Catalog=WIC;Integrated Security=True")>
-    Public Sub ConnectionStringsFollowTheServer(ByVal server As String, ByVal agency As Short, ByVal clinic As Integer, ByVal expected As String)
+    <InlineData("localhost\sqlexpress", "LOCALPC", 1, 102, "Data Source=LOCALPC\sqlexpress;Initial Catalog=WIC;user id=SA;password={0}")>
+    <InlineData("localhost\sqlexpress", "", 2, 0, "Data Source=.\sqlexpress;Initial Catalog=WIC;user id=SA;password={0}")>
+    <InlineData("localhost\sqlexpress", "NDT-HARBOR", 0, 0, "Data Source=NDT-HARBOR\sqlexpress;Initial Catalog=WIC;Integrated Security=True")>
+    <InlineData("localhost", "NDT-HARBOR", 0, 0, "Data Source=NDT-HARBOR;Initial Catalog=WIC;Integrated Security=True")>
+    Public Sub ConnectionStringsFollowTheServer(ByVal source As String, ByVal server As String, ByVal agency As Short, ByVal clinic As Integer, ByVal expected As String)
+        File.WriteAllText(_config, _configText.Replace("localhost\sqlexpress", source))
         Dim root = ProgramStart.Services()
         Using form = root.SmartParts.AddNew(Of LoginForm)()
             LogonDialog.Presenter(form).ChangeConnectionStrings(server, agency, clinic)

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports Microsoft.Practices.CompositeUI.Services
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.SecurityProxyService.Services
 Imports TALMEBEX.Services.Stubs
@@ -10,13 +11,15 @@ Public Class LogonTests
 
     ''' <summary>
     ''' J2: empty password, wrong password, then Tab fills the active clinics; Logon saves the
-    ''' session (encrypted password in the UserSetting cache, SaveActiveSession, SessionID).
+    ''' session (encrypted password in the UserSetting cache, SaveActiveSession, SessionID), and so
+    ''' does saving it again for a clinic from the cached settings.
     ''' </summary>
     <Fact()>
     Public Sub LogonFillsTheClinicsAndSavesTheSession()
         Dim root = ProgramStart.Services()
         Dim security = CType(root.Services.Get(Of ISecurityProxyService)(), SecurityService)
         Dim seen As New List(Of String)
+        Dim presenter As LoginViewPresenter = Nothing, clinic As cStaffClinics = Nothing
         Dim result = New LogonDialog().Logon(root, AddressOf LogonDialog.Activate,
             Sub(f)
                 LogonDialog.Enter(f, "demo", "")
@@ -26,7 +29,11 @@ Public Class LogonTests
                 LogonDialog.Enter(f, "demo", "Demo@123")
                 seen.Add(LogonDialog.Status(f) & "|" & LogonDialog.Clinics(f))
             End Sub,
-            Sub(f) LogonDialog.LogOnTo(f, "2-201"))
+            Sub(f)
+                presenter = LogonDialog.Presenter(f)
+                LogonDialog.LogOnTo(f, "2-201")
+                clinic = CType(ProgramStart.Field(Of ComboBox)(f, "cboClinicList").SelectedItem, cStaffClinics)
+            End Sub)
 
         Assert.Equal(DialogResult.OK, result)
         Assert.Equal({"Enter User ID and Password", "Credentials entered are invalid|", "Ready|1-101,1-102,2-201,2-202"}, seen)
@@ -40,6 +47,8 @@ Public Class LogonTests
         Assert.Equal(settings.SessionID, root.Items("SessionID"))
         Assert.Equal(settings.ClinicID, session.Cln_ID)
         Assert.NotNull(authentication.GetStaffClinics("demo", True, 3))
+        Assert.True(presenter.SaveUserApplicationSettings(clinic))
+        Assert.Equal("Demo@123", New CryptTool().Decrypt(authentication.GetAppSettings().Password))
     End Sub
 
     ''' <summary>J2: each refusal code of the security service shows its message and offers no clinic.</summary>

@@ -161,12 +161,13 @@ End Class
 Public Class ShellEntryView
     Inherits BaseClass_Form
     Friend WithEvents Extender As New WICExtender()
-    Public ReadOnly Field As New TextBox(), Born As New WICDateTimePicker()
+    Public ReadOnly Field As New TextBox(), Born As New WICDateTimePicker(), Notes As New RichTextBox With {.Top = 60, .ReadOnly = True}
 
     Public Sub New()
         Born.Top = 30
         Controls.Add(Field)
         Controls.Add(Born)
+        Controls.Add(Notes)
     End Sub
 End Class
 
@@ -535,12 +536,14 @@ Public Class ShellTests
 
     ''' <summary>
     ''' The Card Activities orders: online (trimmed "Online") with Change PIN only for a CDP host of a
-    ''' state that uses it, each item enabled by its flag (Nothing, blank or "0" disable it); offline
-    ''' (any other method, or none) with only Card Balance Correction following its flag.
+    ''' state that uses it (no host set: none), each item enabled by its flag (Nothing, blank or "0"
+    ''' disable it); offline (any other method, or none) with only Card Balance Correction following
+    ''' its flag.
     ''' </summary>
     <Theory()>
     <InlineData("Online", "CDP", "1,1,1,1,1", "Account Balance Correction+|Benefit Inquiry+|Change PIN+|Unlock PIN+|Print Family Food Benefits+")>
     <InlineData(" Online ", "XYZ", "0, ,N,0,1", "Account Balance Correction-|Benefit Inquiry+|Print Family Food Benefits-|Unlock PIN-")>
+    <InlineData("Online", Nothing, "1,1,1,1,1", "Account Balance Correction+|Benefit Inquiry+|Print Family Food Benefits+|Unlock PIN+")>
     <InlineData("Offline", "CDP", "0,0,0,0,0", "Benefit Inquiry+|Card Balance Correction-|Diagnostics+|Reset PIN+|Print Receipt+|Terminal Check+|Unlock Temp Hot Card+")>
     <InlineData(Nothing, "CDP", "1,0,0,0,0", "Benefit Inquiry+|Card Balance Correction+|Diagnostics+|Reset PIN+|Print Receipt+|Terminal Check+|Unlock Temp Hot Card+")>
     Public Sub CardActivitiesFollowTheSystemParameters(ByVal method As String, ByVal host As String, ByVal flags As String, ByVal items As String)
@@ -556,13 +559,14 @@ Public Class ShellTests
     End Sub
 
     ''' <summary>
-    ''' The program's system parameters with another EBT delivery method (Nothing: none) and host.
+    ''' The program's system parameters with another EBT delivery method and host (Nothing: none).
     ''' </summary>
     Private Shared Sub UseParameters(ByVal root As WorkItem, ByVal method As String, ByVal host As String)
         Dim parameters = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "SystemParameters.xml"))
         Dim delivery = parameters.<Parameter>.Single(Function(p) p.@Name = "EBT.EBTDeliveryMethod")
         If method Is Nothing Then delivery.Remove() Else delivery.@CharacterValue = method
-        parameters.<Parameter>.Single(Function(p) p.@Name = "EBT.EBTDeliveryHost").@CharacterValue = host
+        Dim deliveryHost = parameters.<Parameter>.Single(Function(p) p.@Name = "EBT.EBTDeliveryHost")
+        If host Is Nothing Then deliveryHost.Remove() Else deliveryHost.@CharacterValue = host
         Dim file = Path.GetTempFileName()
         parameters.Save(file)
         root.Services.Remove(GetType(ISystemParameterService))
@@ -663,7 +667,7 @@ Public Class ShellTests
 
     ''' <summary>
     ''' J14: Edit > Cut, Copy and Paste work on the focused field of the view shown in the main
-    ''' workspace; a date picker's text box takes no paste.
+    ''' workspace; a date picker's text box takes no paste, a read-only box only copies on a cut.
     ''' </summary>
     <Fact()>
     Public Sub EditMenuCutsCopiesAndPastesInTheActiveView()
@@ -689,6 +693,13 @@ Public Class ShellTests
             Focus(s, view, dateBox)
             s.MenuItem("&Edit", "&Paste").PerformClick()
             Assert.Equal("", dateBox.Text)
+
+            view.Notes.Text = "NOTE"
+            Focus(s, view, view.Notes)
+            view.Notes.SelectAll()
+            s.MenuItem("&Edit", "Cu&t").PerformClick()
+            Assert.Equal("NOTE", view.Notes.Text)
+            Assert.Equal("NOTE", Clipboard.GetText())
         End Using
     End Sub
 

@@ -101,6 +101,7 @@ Public Class BaseClass_Form
                 End If
             Next
         End If
+        MyBase.OnFormClosing(e)
     End Sub
 
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
@@ -123,7 +124,7 @@ Public Class BaseClass_Form
                 ' The first matching Case wins, and containers are searched recursively for
                 ' labels.
                 Select Case True
-                    Case TypeOf ctl Is ScrollableControl, TypeOf ctl Is GroupBox
+                    Case TypeOf ctl Is ScrollableControl, TypeOf ctl Is GroupBox, TypeOf ctl Is TabControl
                         SetLabelProperties(ctl)
                     Case TypeOf ctl Is UserControl
                         SetLabelProperties(ctl)

@@ -286,6 +286,7 @@ Public Class BaseClass_HeaderNavigator_Form
         txtFocus.Focus()
         _viewShown = True
         SetSecurity()
+        OverrideSecurity()
     End Sub
 #End Region
 

@@ -216,7 +216,7 @@ Public Class BaseClass_Header_Form
                 End If
             Next
         End If
-
+        MyBase.OnFormClosing(e)
     End Sub
 
     ''' <summary>
@@ -224,6 +224,7 @@ Public Class BaseClass_Header_Form
     ''' their own UseMnemonic setting.
     ''' </summary>
     Protected Overrides Sub OnShown(ByVal e As EventArgs)
+        MyBase.OnShown(e)
         SetLabelProperties(Me)
     End Sub
 
@@ -235,9 +236,9 @@ Public Class BaseClass_Header_Form
         If Not container Is Nothing Then
             For Each ctrl As System.Windows.Forms.Control In container.Controls
                 Select Case True
-                    ' GroupBox is not a ScrollableControl, so it is listed separately to be
-                    ' searched as well.
-                    Case TypeOf ctrl Is ScrollableControl, TypeOf ctrl Is GroupBox
+                    ' GroupBox and TabControl are not ScrollableControls, so they are listed
+                    ' separately to be searched as well.
+                    Case TypeOf ctrl Is ScrollableControl, TypeOf ctrl Is GroupBox, TypeOf ctrl Is TabControl
                         SetLabelProperties(ctrl)
                     Case TypeOf ctrl Is UserControl
 

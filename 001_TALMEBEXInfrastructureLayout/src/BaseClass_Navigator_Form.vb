@@ -308,6 +308,7 @@ Public Class BaseClass_Navigator_Form
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
         ' The base OnShown is what runs SetLabelProperties, so overrides must keep this call.
         MyBase.OnShown(e)
+        OverrideSecurity()
     End Sub
 
 

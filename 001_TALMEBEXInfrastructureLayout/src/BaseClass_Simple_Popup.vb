@@ -11,6 +11,7 @@ Partial Public Class BaseClass_Simple_Popup : Inherits Form
     ''' Runs once the form and all its child controls exist, so nested labels are reached.
     ''' </summary>
     Protected Overrides Sub OnShown(ByVal e As EventArgs)
+        MyBase.OnShown(e)
         SetLabelProperties(Me)
     End Sub
 #End Region
@@ -52,8 +53,9 @@ Partial Public Class BaseClass_Simple_Popup : Inherits Form
 #End Region
 
     Private Sub BaseClass_Simple_Popup_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        ' The status label has AutoSize off, so it must be resized to follow the strip.
-        lblBaseStatus.Width = barBaseStatus.Width
+        ' The status label has AutoSize off, so it must be resized to follow the strip, within its
+        ' padding and the label's margins.
+        lblBaseStatus.Width = barBaseStatus.DisplayRectangle.Width - lblBaseStatus.Margin.Horizontal
     End Sub
 
     ''' <summary>
@@ -65,7 +67,7 @@ Partial Public Class BaseClass_Simple_Popup : Inherits Form
         If Not (container Is Nothing) Then
             For Each ctl As System.Windows.Forms.Control In container.Controls
                 Select Case True
-                    Case TypeOf ctl Is ScrollableControl, TypeOf ctl Is GroupBox
+                    Case TypeOf ctl Is ScrollableControl, TypeOf ctl Is GroupBox, TypeOf ctl Is TabControl
                         SetLabelProperties(ctl)
                     Case TypeOf ctl Is UserControl
                         SetLabelProperties(ctl)

@@ -519,7 +519,7 @@ Partial Public Class ShellLayoutViewPresenter
             pasteTextMenuItem.ShortcutKeys = Keys.Shift Or Keys.Insert
             AddHandler pasteTextMenuItem.Click, AddressOf OnPaste
             _editMenuItem.DropDownItems.Insert(3, pasteTextMenuItem)
-            If WorkItem.UIExtensionSites.Contains("Copy_Dropdown") Then
+            If WorkItem.UIExtensionSites.Contains("Paste_Dropdown") Then
                 WorkItem.UIExtensionSites.UnregisterSite("Paste_Dropdown")
             End If
             WorkItem.UIExtensionSites.RegisterSite("Paste_Dropdown", _editMenuItem.DropDownItems)
@@ -601,7 +601,7 @@ Partial Public Class ShellLayoutViewPresenter
                 _cardActivityMenuItem.DropDownItems.Insert(2, CActMenuItem_PrintBenefits)
 
                 'EBT ChangePIN
-                If EBT_DeliveryHost.CharacterValue = "CDP" AndAlso State_UsesChangePIN.CharacterValue = "Yes" Then
+                If EBT_DeliveryHost IsNot Nothing AndAlso State_UsesChangePIN IsNot Nothing AndAlso EBT_DeliveryHost.CharacterValue = "CDP" AndAlso State_UsesChangePIN.CharacterValue = "Yes" Then
                     Dim CActMenuItem_ChangePIN As New ToolStripMenuItem("Change PIN")
                     With CActMenuItem_ChangePIN
                         .Tag = "Change PIN"
@@ -1320,6 +1320,8 @@ Partial Public Class ShellLayoutViewPresenter
                 End Select
                 SetHelpFileContent()
             End If
+            WorkItem.Items.Remove(clinicForm)
+            clinicForm.Dispose()
         End If
         EndProcess()
     End Sub
@@ -1331,6 +1333,8 @@ Partial Public Class ShellLayoutViewPresenter
         Dim aboutForm As AboutView = WorkItem.SmartParts.AddNew(Of AboutView)()
         aboutForm.StartPosition = FormStartPosition.CenterScreen
         aboutForm.ShowDialog()
+        WorkItem.Items.Remove(aboutForm)
+        aboutForm.Dispose()
 
 
     End Sub

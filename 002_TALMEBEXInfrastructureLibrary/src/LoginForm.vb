@@ -260,6 +260,7 @@ Public Class LoginForm
                         ' Tab with the same entries does not authenticate again.
                         _prevUserId = Me.txtUserID.Text.Trim
                         _prevPassword = Me.txtPassword.Text.Trim
+                        _prevToken = Me.txtToken.Text.Trim
 
                         If Not _toUseToken OrElse Not isConnected Then
                             If isConnected Then
@@ -439,7 +440,7 @@ Public Class LoginForm
                 Dim readyToLog As Boolean = cboClinicList.SelectedItem IsNot Nothing
 
                 Dim password As String = txtPassword.Text.Trim
-                If pnlChangePassword.Visible Then
+                If pnlChangePassword.Visible AndAlso readyToLog Then
                     ' Only a mismatch shows a message here; strength and change failures just keep
                     ' the form open.
                     readyToLog = txtNewPassword.Text.Equals(txtConfirmNewPassword.Text)
@@ -516,6 +517,7 @@ Public Class LoginForm
             p.Width = 2
             ' Draws a divider on the right edge of the 500-wide, 362-high settings panel.
             g.DrawLine(p, 499, 0, 499, 362)
+            p.Dispose()
         End If
 
     End Sub
@@ -1152,6 +1154,8 @@ Public Class LoginForm
                         ' computer.
                         If selectedClinic.NDTComputerNm.Trim.ToLower.Equals(Environment.MachineName.ToLower()) Then
                             txtAuthorizationKey.Enabled = True
+                        Else
+                            txtAuthorizationKey.Enabled = False
                         End If
                         txtAuthorizationKey.Text = String.Empty
                     Else
@@ -1211,6 +1215,7 @@ Public Class LoginForm
         If rdoDisconnected.Checked Then
             txtAuthorizationKey.Enabled = False
             txtDisconnectedServer.Enabled = True
+            txtDisconnectedServer.Text = _prevServerName
             lblServerType.Text = "Disconnected Server"
             Me.BindLAandClinic()
 

@@ -710,7 +710,7 @@ Public Class LoginViewPresenter
 
     Public Function SaveUserApplicationSettings(ByVal item As cStaffClinics) As Boolean
         Dim appSetting As cUserApplicationSettings = _authenticationService.GetAppSettings()
-        Return SaveUserApplicationSettings(appSetting.UserID, appSetting.Password, item, Not appSetting.IsDisconnectedLogin)
+        Return SaveUserApplicationSettings(appSetting.UserID, New CryptTool().Decrypt(appSetting.Password), item, Not appSetting.IsDisconnectedLogin)
     End Function
 
     Public Function IsSystemParametersAvailable() As Boolean
@@ -894,7 +894,7 @@ Public Class LoginViewPresenter
 
                 For i As Int32 = 0 To password.Trim().Length - 1
 
-                    Select Case Convert.ToInt32(password.Chars(i))
+                    Select Case Convert.ToInt32(password.Trim().Chars(i))
 
                         Case 65 To 90
                             upper += 1
@@ -1289,10 +1289,10 @@ Public Class LoginViewPresenter
 
                         ' The server is the text between the first '=' and the first '\'. For
                         ' example, "Data Source=OLDPC\SQLEXPRESS" yields "OLDPC", so the named
-                        ' instance is kept. Without a backslash posBs is -1, the length goes
-                        ' negative and Substring throws.
+                        ' instance is kept. Without a backslash it is the text after the '='.
                         Dim posEq As Int32 = connectionStr.IndexOf("="c)
                         Dim posBs As Int32 = connectionStr.IndexOf("\"c)
+                        If posBs < 0 Then posBs = connectionStr.Length
                         Dim server As String = connectionStr.Substring(posEq + 1, posBs - posEq - 1)
                         ' Replace swaps every occurrence of the old server text anywhere in the
                         ' string, not just inside Data Source.
@@ -1335,6 +1335,7 @@ Public Class LoginViewPresenter
 
                         Dim posEq As Int32 = conStr.IndexOf("="c)
                         Dim posBs As Int32 = conStr.IndexOf("\"c)
+                        If posBs < 0 Then posBs = conStr.Length
                         Dim server As String = conStr.Substring(posEq + 1, posBs - posEq - 1)
                         connectionStr = s.Replace(server, serverName)
                         item = item.Replace(s, connectionStr)

@@ -177,11 +177,15 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
         StartSave()
         LockMouse()
         ' The base Save returns False, so EndSave sees False unless a derived class overrides
-        ' Save.
-        Dim isDone As Boolean = Save()
-        UnLockMouse()
-        EndSave(isDone)
-        EndProcess()
+        ' Save, or when Save throws; the exception goes on after AfterProcess.
+        Dim isDone As Boolean
+        Try
+            isDone = Save()
+        Finally
+            UnLockMouse()
+            EndSave(isDone)
+            EndProcess()
+        End Try
     End Sub
 
     <CommandHandler("View/Upload Unapplied Deltas")> _
@@ -415,7 +419,7 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
         ' Only the first binding is considered. A type comes back only when its manager is a
         ' CurrencyManager holding at least one item and the member name is found, matched ignoring
         ' case. Otherwise the result is Nothing.
-        If ctl.DataBindings.Count > 0 Then
+        If ctl IsNot Nothing AndAlso ctl.DataBindings.Count > 0 Then
             Dim bindingManager As BindingManagerBase = ctl.DataBindings(0).BindingManagerBase
             If TypeOf bindingManager Is CurrencyManager Then
                 manager = CType(bindingManager, CurrencyManager)
@@ -585,8 +589,8 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
                     Dim firstText As String = rtb.Text.Substring(0, rtb.SelectionStart)
                     Dim lastText As String = rtb.Text.Substring(rtb.SelectionStart + rtb.SelectionLength)
                     ' The selection reaches the clipboard either way, but the text is removed only
-                    ' while the box is enabled.
-                    If enabled = rtb.Enabled Then rtb.Text = firstText + lastText
+                    ' while the box is enabled and not read only.
+                    If enabled = rtb.Enabled AndAlso Not rtb.ReadOnly Then rtb.Text = firstText + lastText
                 End If
         End Select
     End Sub

@@ -33,7 +33,7 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cActiveSessionDatasetEntity) As service.ActiveSessionDatasetEntity
             Dim result As New service.ActiveSessionDatasetEntity
             'Replicate the ArrayLists
-            result.SessionID = Nothing
+            result.SessionID = SessionID
             ' ClientList is turned into an array so each row is translated one by one into a
             ' service ActiveSession.
             result.ActiveSessionList = service.Translate(Of service.ActiveSession())(value.cActiveSessionList.ToArray)

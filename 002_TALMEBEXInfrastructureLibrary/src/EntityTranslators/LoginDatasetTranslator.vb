@@ -32,7 +32,7 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cLoginDatasetEntity) As TALMEBEX.Services.Security.BusinessObjects.LoginDatasetEntity
             Dim result As New service.LoginDatasetEntity
             'Replicate the ArrayLists
-            result.SessionID = Nothing
+            result.SessionID = SessionID
             ' ClientList is turned into an array so the translator service can map each element to
             ' its service type.
             result.StaffClinicsList = service.Translate(Of service.StaffClinics())(value.cStaffClinicsList.ToArray())

@@ -372,8 +372,8 @@ Namespace BusinessEntities
 
         ''' <summary>
         ''' Takes inches and pounds and returns kg/m² rounded to one decimal. For example, 60 in and
-        ''' 100 lb give 1.524 m and 45.359 kg, and 45.359 / 2.322576 = 19.5296, which becomes 19.53
-        ''' and then 19.5. A zero height or weight returns 0 instead of dividing by zero.
+        ''' 100 lb give 1.524 m and 45.359 kg, and 45.359 / 2.322576 = 19.5296, which rounds to 19.5
+        ''' (halves up). A zero height or weight returns 0 instead of dividing by zero.
         ''' </summary>
         Public Function CalculateBMI(ByVal heightInInches As Decimal, ByVal weightInPounds As Decimal) As Decimal
             'For Parent/Child IDHW Participants add IDHW BMI calculation
@@ -394,11 +394,9 @@ Namespace BusinessEntities
 
                 'For Task # 03185: Round the BMI to 1 decimal and return; not supposed to truncate.
                 '                  If not rounded : BMI value "18.67" appears as "18.6" on screen. We need "18.7".
-                BMI = CDec(Convert.ToInt32(BMI * 100) / 100)
+                BMI = Decimal.Round(BMI, 1, MidpointRounding.AwayFromZero)
             End If
 
-            ' The two-decimal step above and this step both round halves to even, so a value of
-            ' 18.65 after the first step becomes 18.6, not 18.7.
             BMI = Decimal.Round(BMI, 1)
             Return BMI
         End Function

@@ -419,7 +419,7 @@ Public Class WICConstants
 
         Public Const NextReleaseDate As String = "System.NextReleaseDate"
         Public Const VendorIDLength As String = "System.VendorIDLength"
-        Public Const ShowOldParticipantId As String = " ClinicServices.ShowOldParticipantID"
+        Public Const ShowOldParticipantId As String = "ClinicServices.ShowOldParticipantID"
         ''' <summary>
         ''' ShowFarmersMarket and UseFarmersMarket hold the same key and so read one setting.
         ''' Editing the text of one without the other would point them at different settings.

@@ -328,9 +328,9 @@ Namespace WICExtensions
         Public Function ToDateFromDTOWithoutOffset(ByVal source As Object) As Nullable(Of DateTime)
 
             Dim result As DateTime = Nothing
-            ' Only Nothing is screened here. DBNull or blank text reaches Parse as empty text and
+            ' Nothing and DBNull are screened here. Blank text reaches Parse as empty text and
             ' fails there, and ToString formats dates in the current culture.
-            If source IsNot Nothing Then
+            If source IsNot Nothing AndAlso Not IsDBNull(source) Then
                 'Convert to Date
                 result = DateTimeOffset.Parse(source.ToString()).Date
             End If
