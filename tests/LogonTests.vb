@@ -99,7 +99,7 @@ Public Class LogonTests
     ''' <summary>J2: Cancel on the logon dialog of the real program ends it (exit code 0).</summary>
     <Fact()>
     Public Sub CancelEndsTheProgram()
-        Dim folder = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "004_TALMEBEXInfrastructureShell", "src", "bin", "Debug"))
+        Dim folder = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "src", "TALMEBEX.Infrastructure.Shell", "bin", "Debug"))
         Dim start As New ProcessStartInfo("mono", "TALMEBEX.Infrastructure.Shell.exe") With {.WorkingDirectory = folder, .UseShellExecute = False}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         Using program = Process.Start(start)
