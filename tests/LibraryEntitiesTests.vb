@@ -47,10 +47,10 @@ Public Class LibraryEntitiesTests
         Return translator.Translate(Of cLoginDatasetEntity)(server)
     End Function
 
-#Region " J19 translation "
+#Region " Translation "
 
     ''' <summary>
-    ''' J19: login data from the security service becomes client entities (arrays element by
+    ''' Login data from the security service becomes client entities (arrays element by
     ''' element, roles inside clinics) through the start's EntityTranslatorService and goes back
     ''' with its change flags; an active session goes to the service stamped new and comes back
     ''' as loaded; a translator built with a session id sends that id.
@@ -133,10 +133,10 @@ Public Class LibraryEntitiesTests
 
 #End Region
 
-#Region " J18 entities "
+#Region " Entities "
 
     ''' <summary>
-    ''' J18: translated staff entities know they are loaded and unchanged; a user's change makes a
+    ''' Translated staff entities know they are loaded and unchanged; a user's change makes a
     ''' save needed; CloneMe copies a clinic with its own roles (no pending deletes, as new);
     ''' RemoveUnchanged leaves only what must be saved.
     ''' </summary>
@@ -260,10 +260,10 @@ Public Class LibraryEntitiesTests
 
 #End Region
 
-#Region " J20 helpers "
+#Region " Helpers "
 
     ''' <summary>
-    ''' J20: the password the logon keeps in the user settings is stored encrypted and read back
+    ''' The password the logon keeps in the user settings is stored encrypted and read back
     ''' (LoginViewPresenter); the same text always encrypts the same way.
     ''' </summary>
     <Fact()>

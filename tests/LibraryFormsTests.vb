@@ -139,7 +139,7 @@ Public Class LibraryFormsTests
     End Function
 
     ''' <summary>
-    ''' J17: a business form on a navigator base form, built by a work item and shown in the
+    ''' A business form on a navigator base form, built by a work item and shown in the
     ''' shell's deck with add, edit and delete rights: the navigator's buttons move the records and
     ''' reach the form's hooks, the fields turn read only on a move and editable on Edit and Add
     ''' (the navigator's own buttons keep to the navigator's state), a successful delete resets
@@ -158,18 +158,18 @@ Public Class LibraryFormsTests
             form.CanDelete = True
             root.Workspaces("MainWorkspace").Show(form)
             Application.DoEvents()
-            Dim f As BaseFormFields = form.Fields
+            Dim fields As BaseFormFields = form.Fields
             Dim navigator As NavigatorUserControl = form.NavigatorControl
-            Dim editable = Function() Not f.Amount.ReadOnly AndAlso f.Choice.Enabled AndAlso f.WicChoice.Enabled AndAlso Not f.Day.ReadOnly
-            Dim locked = Function() f.Amount.ReadOnly AndAlso Not f.Choice.Enabled AndAlso Not f.WicChoice.Enabled AndAlso f.Day.ReadOnly
+            Dim editable = Function() Not fields.Amount.ReadOnly AndAlso fields.Choice.Enabled AndAlso fields.WicChoice.Enabled AndAlso Not fields.Day.ReadOnly
+            Dim locked = Function() fields.Amount.ReadOnly AndAlso Not fields.Choice.Enabled AndAlso Not fields.WicChoice.Enabled AndAlso fields.Day.ReadOnly
 
             Assert.True(NavButton(form, "btnEdit").Enabled)
             NavButton(form, "btnMoveNext").PerformClick()
-            Assert.Equal(1, f.Records.Position)
-            Assert.Equal("2", f.Amount.Text)
+            Assert.Equal(1, fields.Records.Position)
+            Assert.Equal("2", fields.Amount.Text)
             Assert.True(locked())
             NavButton(form, "btnMovePrevious").PerformClick()
-            Assert.Equal(0, f.Records.Position)
+            Assert.Equal(0, fields.Records.Position)
 
             NavButton(form, "btnEdit").PerformClick()
             Assert.True(editable())
@@ -180,7 +180,7 @@ Public Class LibraryFormsTests
             Assert.True(NavButton(form, "btnMoveNext").Enabled)
 
             NavButton(form, "btnAddNew").PerformClick()
-            Assert.Equal(4, f.Records.Count)
+            Assert.Equal(4, fields.Records.Count)
             Assert.True(editable())
 
             Dim dateBox = ProgramStart.Field(Of TextBox)(navigator, "txtDate")

@@ -150,7 +150,7 @@ Public Class LibraryPresenterTests
     End Function
 
     ''' <summary>
-    ''' J15: the Save task lands on the shell's toolbar and File menu (Ctrl+S); either runs the save
+    ''' The Save task lands on the shell's toolbar and File menu (Ctrl+S); either runs the save
     ''' sequence, which a failing save still ends; DenyWriteAccess greys both; its removal takes
     ''' both away; the deltas item calls the presenter; the message board and mouse topics reach
     ''' subscribers; CloseView takes the view out of its workspace.
@@ -173,8 +173,7 @@ Public Class LibraryPresenterTests
             Assert.Equal(sequence, String.Join(",", presenter.Log))
             presenter.Log.Clear()
             Dim keyMessage = Message.Create(shell.ParentForm.Handle, &H100, New IntPtr(Keys.S), IntPtr.Zero)
-            Dim args As Object() = {keyMessage, Keys.Control Or Keys.S}
-            Dim handled = GetType(Form).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(shell.ParentForm, args)
+            Dim handled = GetType(Form).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(shell.ParentForm, {keyMessage, Keys.Control Or Keys.S})
             Assert.True(CBool(handled))
             Assert.Equal(sequence, String.Join(",", presenter.Log))
             presenter.Log.Clear()
@@ -264,7 +263,7 @@ Public Class LibraryPresenterTests
     End Sub
 
     ''' <summary>
-    ''' J16 and WorkspaceLocatorService: a ControlledWorkItem builds its controller with itself as
+    ''' WorkItemController and WorkspaceLocatorService: a ControlledWorkItem builds its controller with itself as
     ''' the work item; the controller shows views in the shell's deck (reused by id, new without),
     ''' tab and window workspaces, and shows a view it created beforehand; the locator finds the
     ''' workspace holding a view through the parent work items.

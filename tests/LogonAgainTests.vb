@@ -23,7 +23,7 @@ Public Class LogonListener
     End Sub
 End Class
 
-''' <summary>J6: token logon, logon again after a session time-out, single sign-on.</summary>
+''' <summary>Token logon, logon again after a session time-out, single sign-on.</summary>
 Public Class LogonAgainTests
 
     ''' <summary>The logon the registered IAuthenticationService shows, run with the steps.</summary>
@@ -38,7 +38,7 @@ Public Class LogonAgainTests
         Return dialog
     End Function
 
-    ''' <summary>J6: with a token (UseToken = 1), the user ID, password and token log on.</summary>
+    ''' <summary>With a token (UseToken = 1), the user ID, password and token log on.</summary>
     <Fact()>
     Public Sub TokenLogon()
         Dim root = ProgramStart.Services()
@@ -51,7 +51,7 @@ Public Class LogonAgainTests
     End Sub
 
     ''' <summary>
-    ''' J6: after a session time-out (SetForLoginAgain in the root work item) the logon keeps the
+    ''' After a session time-out (SetForLoginAgain in the root work item) the logon keeps the
     ''' user, asks only the password, preselects the session's clinic and starts a new session.
     ''' </summary>
     <Fact()>
@@ -83,7 +83,7 @@ Public Class LogonAgainTests
     End Sub
 
     ''' <summary>
-    ''' J6: single sign-on (SSOLoginResult) logs the named user on to the first clinic without
+    ''' Single sign-on (SSOLoginResult) logs the named user on to the first clinic without
     ''' asking; an unknown name leaves only the message and Cancel.
     ''' </summary>
     <Theory()>

@@ -2,7 +2,7 @@ Imports TALMEBEX.ApplicationBlocks.Caching
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Imports Xunit
 
-''' <summary>J2 across starts of the program: the caches kept in isolated storage.</summary>
+''' <summary>Logon across starts of the program: the caches kept in isolated storage.</summary>
 Public Class LogonCacheTests
 
     ''' <summary>

@@ -7,7 +7,7 @@ Imports TALMEBEX.SecurityProxyService.Services
 Imports TALMEBEX.Services.Stubs
 Imports Xunit
 
-''' <summary>J5: NDT and disconnected logon.</summary>
+''' <summary>NDT and disconnected logon.</summary>
 Public Class LogonOfflineTests
 
     Private Shared Sub SaveSettings(ByVal settings As cApplicationSettings)
@@ -16,7 +16,7 @@ Public Class LogonOfflineTests
     End Sub
 
     ''' <summary>
-    ''' J5: on the clinic's NDT server (this machine, synchronized with clinic 1-102) the mode box
+    ''' On the clinic's NDT server (this machine, synchronized with clinic 1-102) the mode box
     ''' starts the disconnected services, and Logon unlocks and locks the clinic with the key;
     ''' a missing or wrong key is refused with its message and the dialog stays open.
     ''' </summary>
@@ -48,7 +48,7 @@ Public Class LogonOfflineTests
     End Sub
 
     ''' <summary>
-    ''' J5: the clinics offered at logon follow the mode and the synchronized agency and clinic;
+    ''' The clinics offered at logon follow the mode and the synchronized agency and clinic;
     ''' the settings panel lists each agency's clinics for the mode.
     ''' </summary>
     <Theory()>

@@ -2,7 +2,7 @@ Imports TALMEBEX.ApplicationBlocks.Caching
 Imports TALMEBEX.Infrastructure.Library
 Imports Xunit
 
-''' <summary>J3: change password at logon.</summary>
+''' <summary>Change password at logon.</summary>
 Public Class LogonPasswordTests
 
     ''' <summary>Types the new password twice and clicks Log on; the dialog's status then.</summary>
@@ -14,7 +14,7 @@ Public Class LogonPasswordTests
     End Function
 
     ''' <summary>
-    ''' J3: the link opens the panel (and closes it again, leaving the password editable); a
+    ''' The link opens the panel (and closes it again, leaving the password editable); a
     ''' mismatch, a weak password and a recent one are refused with their messages while the
     ''' dialog stays open; a good one is stored and logs on.
     ''' </summary>
@@ -49,7 +49,7 @@ Public Class LogonPasswordTests
     End Sub
 
     ''' <summary>
-    ''' J3: an expired password opens the panel and logs on with a new one; without the password
+    ''' An expired password opens the panel and logs on with a new one; without the password
     ''' rules from the start it sends the user to the help desk instead; without a clinic to log on
     ''' to the password is left as it is.
     ''' </summary>
@@ -75,7 +75,7 @@ Public Class LogonPasswordTests
         Assert.Equal(rules AndAlso clinic, security.LogonUser("expired", "Expired@2", True) > 0)
     End Sub
 
-    ''' <summary>J3: the strength rules read from the PasswordParams cache the start fills.</summary>
+    ''' <summary>The strength rules read from the PasswordParams cache the start fills.</summary>
     <Theory()>
     <InlineData("Ab1!", "Password must be a minimum of 8 and a maximum of 20 character(s)")>
     <InlineData("Abcdefghij1!Abcdefghij", "Password must be a minimum of 8 and a maximum of 20 character(s)")>
@@ -93,7 +93,7 @@ Public Class LogonPasswordTests
         End Using
     End Sub
 
-    ''' <summary>J3: the security service's answers to ChangePassword and their messages.</summary>
+    ''' <summary>The security service's answers to ChangePassword and their messages.</summary>
     <Theory()>
     <InlineData("demo", "Wrong@1", "New@1234", "Credentials entered are invalid")>
     <InlineData("nobody", "Nobody@1", "New@1234", "User ID is not a valid WIC user ID")>

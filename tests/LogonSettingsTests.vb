@@ -6,7 +6,7 @@ Imports TALMEBEX.Infrastructure.Library
 Imports Xunit
 
 ''' <summary>
-''' J4: application settings at logon. Each test runs in a folder of its own holding the sync
+''' Application settings at logon. Each test runs in a folder of its own holding the sync
 ''' client's config file and a database backup; the sync settings file sits where the program
 ''' looks for it (beside the program's folder), and the program's config file is put back after.
 ''' </summary>
@@ -69,7 +69,7 @@ Public Class LogonSettingsTests
     End Function
 
     ''' <summary>
-    ''' J4: the settings icon opens the panel bound to the settings, the user's agencies and the
+    ''' The settings icon opens the panel bound to the settings, the user's agencies and the
     ''' sync client file; Save stores disconnected settings in the AppSettings cache, writes the
     ''' sync file and rewrites the connection strings; Exit drops unsaved changes; the next start of
     ''' the program finds the saved settings.
@@ -122,7 +122,7 @@ Public Class LogonSettingsTests
     End Sub
 
     ''' <summary>
-    ''' J4: Restore asks first and, with no SQL Server here, ends in its error message with the
+    ''' Restore asks first and, with no SQL Server here, ends in its error message with the
     ''' mouse it locked released again.
     ''' </summary>
     <Fact()>
@@ -144,7 +144,7 @@ Public Class LogonSettingsTests
     End Sub
 
     ''' <summary>
-    ''' J4: the TALMEBEX... and ...Entities connection strings of the program's config (its data
+    ''' The TALMEBEX... and ...Entities connection strings of the program's config (its data
     ''' source with or without a named instance) get the server and, for a synchronized agency, the
     ''' generated agency or clinic database login.
     ''' </summary>
@@ -165,7 +165,7 @@ Public Class LogonSettingsTests
     End Sub
 
     ''' <summary>
-    ''' J4: the sync client file's values in the panel (unreadable ones shown as 180 and 10) and
+    ''' The sync client file's values in the panel (unreadable ones shown as 180 and 10) and
     ''' Save writing only the values typed (blank or 0 leaves a value as it is).
     ''' </summary>
     <Theory()>

@@ -6,11 +6,11 @@ Imports TALMEBEX.SecurityProxyService.Services
 Imports TALMEBEX.Services.Stubs
 Imports Xunit
 
-''' <summary>J2: log on.</summary>
+''' <summary>Log on.</summary>
 Public Class LogonTests
 
     ''' <summary>
-    ''' J2: empty password, wrong password, then Tab fills the active clinics; Logon saves the
+    ''' Empty password, wrong password, then Tab fills the active clinics; Logon saves the
     ''' session (encrypted password in the UserSetting cache, SaveActiveSession, SessionID), and so
     ''' does saving it again for a clinic from the cached settings.
     ''' </summary>
@@ -51,7 +51,7 @@ Public Class LogonTests
         Assert.Equal("Demo@123", New CryptTool().Decrypt(authentication.GetAppSettings().Password))
     End Sub
 
-    ''' <summary>J2: each refusal code of the security service shows its message and offers no clinic.</summary>
+    ''' <summary>Each refusal code of the security service shows its message and offers no clinic.</summary>
     <Theory()>
     <InlineData("demo", "Wrong@1", Nothing, -1, "Credentials entered are invalid")>
     <InlineData("noclinic", "Noclinic@1", Nothing, -2, "Could not authenticate the Credentials entered, please try again.")>
@@ -72,7 +72,7 @@ Public Class LogonTests
     End Sub
 
     ''' <summary>
-    ''' J2: the success code packs the expiry warning, the days left (the warning box) and the
+    ''' The success code packs the expiry warning, the days left (the warning box) and the
     ''' version of the user's clinic data (the cached clinic list).
     ''' </summary>
     <Theory()>
@@ -96,7 +96,7 @@ Public Class LogonTests
         Assert.NotNull(CType(root.Services.Get(Of IAuthenticationService)(), AuthenticationService).GetStaffClinics("soon", True, 1))
     End Sub
 
-    ''' <summary>J2: Cancel on the logon dialog of the real program ends it (exit code 0).</summary>
+    ''' <summary>Cancel on the logon dialog of the real program ends it (exit code 0).</summary>
     <Fact()>
     Public Sub CancelEndsTheProgram()
         Dim folder = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "src", "TALMEBEX.Infrastructure.Shell", "bin", "Debug"))

@@ -12,20 +12,20 @@ Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.Infrastructure.Shell
 Imports TALMEBEX.Services.Stubs
 Imports Xunit
-Imports Gate = SCSFContrib.CompositeUI.WinForms.Workspaces
+Imports ScsfWorkspaces = SCSFContrib.CompositeUI.WinForms.Workspaces
 
 ''' <summary>
 ''' A business module as the shell meets it: each event publishes the global topic of its name.
 ''' </summary>
 Public Class ShellModule
-    <EventPublication("PreRequestScheduler", PublicationScope.Global)> Public Event PreRequestScheduler As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestCS", PublicationScope.Global)> Public Event PreRequestCS As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestFM", PublicationScope.Global)> Public Event PreRequestFM As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestSA", PublicationScope.Global)> Public Event PreRequestSA As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestVM", PublicationScope.Global)> Public Event PreRequestVM As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestOP", PublicationScope.Global)> Public Event PreRequestOP As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestReport", PublicationScope.Global)> Public Event PreRequestReport As EventHandler(Of Gate.EventArgs(Of Boolean))
-    <EventPublication("PreRequestFN", PublicationScope.Global)> Public Event PreRequestFN As EventHandler(Of Gate.EventArgs(Of Boolean))
+    <EventPublication("PreRequestScheduler", PublicationScope.Global)> Public Event PreRequestScheduler As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestCS", PublicationScope.Global)> Public Event PreRequestCS As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestFM", PublicationScope.Global)> Public Event PreRequestFM As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestSA", PublicationScope.Global)> Public Event PreRequestSA As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestVM", PublicationScope.Global)> Public Event PreRequestVM As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestOP", PublicationScope.Global)> Public Event PreRequestOP As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestReport", PublicationScope.Global)> Public Event PreRequestReport As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
+    <EventPublication("PreRequestFN", PublicationScope.Global)> Public Event PreRequestFN As EventHandler(Of ScsfWorkspaces.EventArgs(Of Boolean))
     <EventPublication("RequestScheduler", PublicationScope.Global)> Public Event RequestScheduler As EventHandler(Of EventArgs)
     <EventPublication("RequestCS", PublicationScope.Global)> Public Event RequestCS As EventHandler(Of EventArgs)
     <EventPublication("RequestFM", PublicationScope.Global)> Public Event RequestFM As EventHandler(Of EventArgs)
@@ -87,67 +87,67 @@ Public Class ShellListener
     <EventSubscription("ClinicChanged")> Public Sub OnClinicChanged(ByVal sender As Object, ByVal e As EventArgs(Of String))
         Log.Add("ClinicChanged " & e.Data)
     End Sub
-    <EventSubscription("CloseFamilyAlerts")> Public Sub A(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CloseFamilyAlerts")> Public Sub OnCloseFamilyAlerts(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CloseFamilyAlerts") : End Sub
-    <EventSubscription("LockMouse")> Public Sub B(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LockMouse")> Public Sub OnLockMouse(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LockMouse") : End Sub
-    <EventSubscription("UnlockMouse")> Public Sub C(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("UnlockMouse")> Public Sub OnUnlockMouse(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("UnlockMouse") : End Sub
-    <EventSubscription("BeforeLoadScheduler")> Public Sub D1(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadScheduler")> Public Sub OnBeforeLoadScheduler(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadScheduler") : End Sub
-    <EventSubscription("BeforeLoadCS")> Public Sub D2(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadCS")> Public Sub OnBeforeLoadCS(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadCS") : End Sub
-    <EventSubscription("BeforeLoadFM")> Public Sub D3(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadFM")> Public Sub OnBeforeLoadFM(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadFM") : End Sub
-    <EventSubscription("BeforeLoadSA")> Public Sub D4(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadSA")> Public Sub OnBeforeLoadSA(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadSA") : End Sub
-    <EventSubscription("BeforeLoadVM")> Public Sub D5(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadVM")> Public Sub OnBeforeLoadVM(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadVM") : End Sub
-    <EventSubscription("BeforeLoadOP")> Public Sub D6(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadOP")> Public Sub OnBeforeLoadOP(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadOP") : End Sub
-    <EventSubscription("BeforeLoadReports")> Public Sub D7(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadReports")> Public Sub OnBeforeLoadReports(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadReports") : End Sub
-    <EventSubscription("BeforeLoadFN")> Public Sub D8(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("BeforeLoadFN")> Public Sub OnBeforeLoadFN(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("BeforeLoadFN") : End Sub
-    <EventSubscription("LoadScheduler")> Public Sub E1(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadScheduler")> Public Sub OnLoadScheduler(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadScheduler") : End Sub
-    <EventSubscription("LoadCS")> Public Sub E2(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadCS")> Public Sub OnLoadCS(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadCS") : End Sub
-    <EventSubscription("LoadFM")> Public Sub E3(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadFM")> Public Sub OnLoadFM(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadFM") : End Sub
-    <EventSubscription("LoadSA")> Public Sub E4(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadSA")> Public Sub OnLoadSA(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadSA") : End Sub
-    <EventSubscription("LoadVM")> Public Sub E5(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadVM")> Public Sub OnLoadVM(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadVM") : End Sub
-    <EventSubscription("LoadOP")> Public Sub E6(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadOP")> Public Sub OnLoadOP(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadOP") : End Sub
-    <EventSubscription("LoadReport")> Public Sub E7(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadReport")> Public Sub OnLoadReport(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadReport") : End Sub
-    <EventSubscription("LoadFN")> Public Sub E8(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("LoadFN")> Public Sub OnLoadFN(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("LoadFN") : End Sub
-    <EventSubscription("CardBenefitInquiry")> Public Sub F1(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardBenefitInquiry")> Public Sub OnCardBenefitInquiry(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardBenefitInquiry") : End Sub
-    <EventSubscription("CardBenefitInquiryOnine")> Public Sub F2(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardBenefitInquiryOnine")> Public Sub OnCardBenefitInquiryOnline(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardBenefitInquiryOnine") : End Sub
-    <EventSubscription("CardBalanceCorrection")> Public Sub F3(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardBalanceCorrection")> Public Sub OnCardBalanceCorrection(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardBalanceCorrection") : End Sub
-    <EventSubscription("CardBalanceCorrectionOnline")> Public Sub F4(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardBalanceCorrectionOnline")> Public Sub OnCardBalanceCorrectionOnline(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardBalanceCorrectionOnline") : End Sub
-    <EventSubscription("CardChangePINOnline")> Public Sub F5(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardChangePINOnline")> Public Sub OnCardChangePINOnline(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardChangePINOnline") : End Sub
-    <EventSubscription("CardDiagnostics")> Public Sub F6(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardDiagnostics")> Public Sub OnCardDiagnostics(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardDiagnostics") : End Sub
-    <EventSubscription("CardForgottenPIN")> Public Sub F7(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardForgottenPIN")> Public Sub OnCardForgottenPIN(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardForgottenPIN") : End Sub
-    <EventSubscription("CardPrintBenefits")> Public Sub F8(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardPrintBenefits")> Public Sub OnCardPrintBenefits(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardPrintBenefits") : End Sub
-    <EventSubscription("CardPrintBenefitsOnline")> Public Sub F9(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardPrintBenefitsOnline")> Public Sub OnCardPrintBenefitsOnline(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardPrintBenefitsOnline") : End Sub
-    <EventSubscription("CardTerminalCheck")> Public Sub F10(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardTerminalCheck")> Public Sub OnCardTerminalCheck(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardTerminalCheck") : End Sub
-    <EventSubscription("CardUnlock")> Public Sub F11(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardUnlock")> Public Sub OnCardUnlock(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardUnlock") : End Sub
-    <EventSubscription("CardUnlockOnline")> Public Sub F12(ByVal s As Object, ByVal e As EventArgs)
+    <EventSubscription("CardUnlockOnline")> Public Sub OnCardUnlockOnline(ByVal sender As Object, ByVal e As EventArgs)
         Log.Add("CardUnlockOnline") : End Sub
 
     Public Function TakeLog() As String
@@ -247,10 +247,10 @@ End Class
 
 Public Class ShellTests
 
-#Region "J7 Change Clinic, J8 About, J9 Help, Exit and Card Reset"
+#Region "Change Clinic, About, Help, Exit and Card Reset"
 
     ''' <summary>
-    ''' J7: demo logs on to 1-101; Ctrl+G asks the open view to close, lists demo's active clinics,
+    ''' The user demo logs on to 1-101; Ctrl+G asks the open view to close, lists demo's active clinics,
     ''' and OK starts a new session for 1-102 and raises ClinicChanged with the current area. Cancel
     ''' loads the current area again; a view that stays open (CloseYourView vetoed) stops it all.
     ''' </summary>
@@ -298,7 +298,7 @@ Public Class ShellTests
     End Sub
 
     ''' <summary>
-    ''' J8: Help > About shows "About TALMEBEX" (System.SystemName), the version, the program
+    ''' Help > About shows "About TALMEBEX" (System.SystemName), the version, the program
     ''' folder's .exe then .dll files with versions behind Show/Hide Assemblies, and Close closes it,
     ''' leaving the main window usable.
     ''' </summary>
@@ -341,7 +341,7 @@ Public Class ShellTests
     End Sub
 
     ''' <summary>
-    ''' J9: Help > User Help starts TALMEBEX_Help.chm from the working directory, the program's
+    ''' Help > User Help starts TALMEBEX_Help.chm from the working directory, the program's
     ''' folder in the start command, where the placeholder is shipped. Mono never hands a document
     ''' to an opener: it runs the file itself, and a file that is there but is no program is refused
     ''' with "Access denied" (5; a missing one gives 2). File > Exit closes the main window; Card
@@ -379,10 +379,10 @@ Public Class ShellTests
 
 #End Region
 
-#Region "J10 Business areas"
+#Region "Business areas"
 
     ''' <summary>
-    ''' J10: a module asks for an area (PreRequest...: the shell asks the open view to close and
+    ''' A module asks for an area (PreRequest...: the shell asks the open view to close and
     ''' answers True in the gate's Data), then requests it: the shell raises CloseFamilyAlerts (not
     ''' for CS), BeforeLoad... and Load..., sets the area's help topic, and a second PreRequest for
     ''' the area now shown is refused.
@@ -398,13 +398,13 @@ Public Class ShellTests
     <InlineData("FN", "CloseFamilyAlerts BeforeLoadFN LoadFN", "/finance_panels/finance_overview.htm")>
     Public Sub BusinessAreaOpensThroughTheGate(ByVal area As String, ByVal raised As String, ByVal helpTopic As String)
         Using s As New ShellSession()
-            Dim gate As New Gate.EventArgs(Of Boolean)(False)
+            Dim gate As New ScsfWorkspaces.EventArgs(Of Boolean)(False)
             s.Module.Raise("PreRequest" & area, gate)
             Assert.True(gate.Data)
             s.Module.Raise("Request" & area, EventArgs.Empty)
             Assert.Equal("CloseYourView " & raised, s.Listener.TakeLog())
             Assert.Equal(helpTopic, ProgramStart.Field(Of HelpProvider)(s.View, "hpHelp").GetHelpKeyword(s.View))
-            Dim again As New Gate.EventArgs(Of Boolean)(True)
+            Dim again As New ScsfWorkspaces.EventArgs(Of Boolean)(True)
             s.Module.Raise("PreRequest" & area, again)
             Assert.False(again.Data)
             Assert.Equal("", s.Listener.TakeLog())
@@ -419,7 +419,7 @@ Public Class ShellTests
     Public Sub GateRefusesWhileAViewStaysOpenOrAnAreaIsLoading()
         Using s As New ShellSession()
             Dim Ask = Function(area As String) As Boolean
-                          Dim gate As New Gate.EventArgs(Of Boolean)(True)
+                          Dim gate As New ScsfWorkspaces.EventArgs(Of Boolean)(True)
                           s.Module.Raise("PreRequest" & area, gate)
                           Return gate.Data
                       End Function
@@ -454,10 +454,10 @@ Public Class ShellTests
 
 #End Region
 
-#Region "J11 Menus from modules"
+#Region "Menus from modules"
 
     ''' <summary>
-    ''' J11: modules add File items (after the hidden anchor, in the order they come) and remove them
+    ''' Modules add File items (after the hidden anchor, in the order they come) and remove them
     ''' by text, add and remove the Edit (Cut, Copy, Paste, Shift+Insert), View and Printouts menus
     ''' with their items, and reverse the toolbar.
     ''' </summary>
@@ -500,10 +500,10 @@ Public Class ShellTests
 
 #End Region
 
-#Region "J12 Card Activities"
+#Region "Card Activities"
 
     ''' <summary>
-    ''' J12: the Card Activities menu, online or offline by the EBT.* parameters; a guarded item
+    ''' The Card Activities menu, online or offline by the EBT.* parameters; a guarded item
     ''' raises BeforeCardActivities first and its card topic only when no module stopped it; the
     ''' others raise their topic at once; CActMenuDelete takes the menu away.
     ''' </summary>
@@ -576,10 +576,10 @@ Public Class ShellTests
 
 #End Region
 
-#Region "J13 Status and access"
+#Region "Status and access"
 
     ''' <summary>
-    ''' J13: the status line follows StatusUpdate and StatusUpdateWithLock (which locks the mouse
+    ''' The status line follows StatusUpdate and StatusUpdateWithLock (which locks the mouse
     ''' first, or unlocks it last); Document Scan and R&amp;R Signature Capture File items follow their
     ''' events.
     ''' </summary>
@@ -663,10 +663,10 @@ Public Class ShellTests
 
 #End Region
 
-#Region "J14 Edit on the active view"
+#Region "Edit on the active view"
 
     ''' <summary>
-    ''' J14: Edit > Cut, Copy and Paste work on the focused field of the view shown in the main
+    ''' Edit > Cut, Copy and Paste work on the focused field of the view shown in the main
     ''' workspace; a date picker's text box takes no paste, a read-only box only copies on a cut.
     ''' </summary>
     <Fact()>

@@ -6,7 +6,7 @@ Imports Xunit
 Public Class StartTests
 
     ''' <summary>
-    ''' J1 and J2: the program starts, shows the logon dialog, logs demo on to the first clinic and
+    ''' The program starts, shows the logon dialog, logs demo on to the first clinic and
     ''' opens the main window with its menus, toolbar and status.
     ''' </summary>
     <Fact()>

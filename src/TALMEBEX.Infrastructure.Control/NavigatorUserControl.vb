@@ -1,4 +1,3 @@
-Imports TALMEBEX.Infrastructure.Interface
 
 ''' <summary>
 ''' Record navigator of the navigator forms. It shows the records of a BindingSource in a combo

@@ -94,9 +94,7 @@ Public Class BaseClass_Form
             For Each item As System.ComponentModel.IComponent In Me.components.Components
                 If TypeOf item Is BindingSource Then
                     With CType(item, BindingSource)
-                        If Not CType(item, BindingSource) Is Nothing Then
-                            .RaiseListChangedEvents = False
-                        End If
+                        .RaiseListChangedEvents = False
                     End With
                 End If
             Next

@@ -90,7 +90,7 @@ Public Class BaseClass_HeaderNavigator_Form
 #Region "Methods"
 
 #Region "Form View Methods"
-    Private Sub BaseClass_Navigator_Form_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
+    Private Sub BaseClass_HeaderNavigator_Form_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         'Hook up the form size change handler with the size of both the header and navigator
 
         'Convenience variables

@@ -256,7 +256,7 @@ Public Class BaseClass_Header_Form
     ' the grid then the on the dgCellclick or when the column is highlighted the
     ' right hand columns would show.  This code will fix the problem.
 
-    Private Sub BaseClass_Form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub BaseClass_Header_Form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ResizeGrids(Me.Controls)
     End Sub
 

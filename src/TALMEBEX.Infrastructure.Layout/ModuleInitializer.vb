@@ -19,8 +19,8 @@ Public Class ModuleInitializer : Inherits ModuleInit
         _rootWorkItem.Workspaces("LayoutWorkspace").Show(shell)
 
         ' The shell's form becomes the owner of the windows shown in this workspace.
-        Dim _modalWindowsWorkspace As New WindowWorkspace(shell.ParentForm)
-        _rootWorkItem.Workspaces.Add(_modalWindowsWorkspace, "ModalWindows")
+        Dim modalWindowsWorkspace As New WindowWorkspace(shell.ParentForm)
+        _rootWorkItem.Workspaces.Add(modalWindowsWorkspace, "ModalWindows")
 
     End Sub
 

@@ -438,9 +438,7 @@ Partial Public Class ShellLayoutViewPresenter
 
     <EventSubscription("FileMenuUpdate", ThreadOption.UserInterface)> _
     Public Sub OnUpdateFileMenu(ByVal sender As Object, ByVal e As EventArgs(Of ToolStripMenuItem))
-        Dim uiExtensionSites As UIExtensionSiteCollection = WorkItem.UIExtensionSites
-        Dim item As ToolStripMenuItem = e.Data
-        uiExtensionSites("File_DropDown").Add(Of ToolStripMenuItem)(item)
+        WorkItem.UIExtensionSites("File_DropDown").Add(Of ToolStripMenuItem)(e.Data)
     End Sub
 
     <EventSubscription("PrintMenuUpdate", ThreadOption.UserInterface)> _
@@ -547,11 +545,11 @@ Partial Public Class ShellLayoutViewPresenter
         ' menu.
         WorkItem.UIExtensionSites.RegisterSite("CardActivity_DropDown", CActMenuItem)
 
-        Dim MethodServiceInstance As SystemParameterController.Interface.Services.ISystemParameterService = WorkItem.Services.Get(Of SystemParameterController.Interface.Services.ISystemParameterService)()
+        Dim sysParamService As SystemParameterController.Interface.Services.ISystemParameterService = WorkItem.Services.Get(Of SystemParameterController.Interface.Services.ISystemParameterService)()
 
-        Dim EBT_DeliveryMethod As SystemParameterController.Interface.BusinessEntities.cSystemParameter = MethodServiceInstance.GetSystemParameter("EBT.EBTDeliveryMethod")
-        Dim EBT_DeliveryHost As SystemParameterController.Interface.BusinessEntities.cSystemParameter = MethodServiceInstance.GetSystemParameter("EBT.EBTDeliveryHost")
-        Dim State_UsesChangePIN As SystemParameterController.Interface.BusinessEntities.cSystemParameter = MethodServiceInstance.GetSystemParameter("System.EBT.Online.StateUsesChangePIN")
+        Dim EBT_DeliveryMethod As SystemParameterController.Interface.BusinessEntities.cSystemParameter = sysParamService.GetSystemParameter("EBT.EBTDeliveryMethod")
+        Dim EBT_DeliveryHost As SystemParameterController.Interface.BusinessEntities.cSystemParameter = sysParamService.GetSystemParameter("EBT.EBTDeliveryHost")
+        Dim State_UsesChangePIN As SystemParameterController.Interface.BusinessEntities.cSystemParameter = sysParamService.GetSystemParameter("System.EBT.Online.StateUsesChangePIN")
         'Validate EBT Delivery
         If ((Not (EBT_DeliveryMethod Is Nothing)) AndAlso (Not (EBT_DeliveryMethod.CharacterValue Is Nothing))) Then
             ' Surrounding spaces are trimmed, so " Online " also selects the online menu.
@@ -835,15 +833,15 @@ Partial Public Class ShellLayoutViewPresenter
 
     <EventSubscription("ReverseToolbarItems", ThreadOption.UserInterface)> _
     Public Sub reverseToolbarItemOrder(ByVal sender As Object, ByVal e As EventArgs)
-        ' Reverses the tool STRIP ORDer so BACK comes before FORWARD.
+        ' Reverses the toolstrip order so Back comes before Forward.
         Dim itemsMain As ToolStripItemCollection = View.MainToolbarStrip.Items
         ' Each pass moves the current last item to position i. With A, B, C: C goes to 0, giving
         ' C, A, B; B goes to 1, giving C, B, A; A is already last and stays. Count never changes
         ' because every Remove is matched by an Insert.
         For i As Integer = 0 To itemsMain.Count - 1
-            Dim tmp As ToolStripItem = itemsMain.Item(itemsMain.Count - 1)
+            Dim lastItem As ToolStripItem = itemsMain.Item(itemsMain.Count - 1)
             View.MainToolbarStrip.Items.Remove(itemsMain.Item(itemsMain.Count - 1))
-            View.MainToolbarStrip.Items.Insert(i, tmp)
+            View.MainToolbarStrip.Items.Insert(i, lastItem)
         Next i
     End Sub
 
@@ -928,9 +926,7 @@ Partial Public Class ShellLayoutViewPresenter
     ''' type, so the toolbar loop always uses this one, even for a menu item placed on the toolbar.
     ''' </summary>
     Private Sub SetDenyWriteAccess(ByVal Item As ToolStripItem, ByVal Deny As Boolean)
-        Dim ToolTipText As String = Item.ToolTipText
-
-        Select Case ToolTipText
+        Select Case Item.ToolTipText
             Case "Save", "New Family", "Add new vendor", "New Appointment"
                 Item.Enabled = Not Deny
         End Select
@@ -942,14 +938,10 @@ Partial Public Class ShellLayoutViewPresenter
     ''' matched items; False enables them again.
     ''' </summary>
     Private Sub SetDenyWriteAccess(ByVal Item As ToolStripMenuItem, ByVal Deny As Boolean)
-        Dim Tag As String
-
-
         If ((TypeOf Item.Tag Is String)) Then
-            Tag = Item.Tag.ToString
             'Disable right click and menu items
 
-            Select Case Tag
+            Select Case Item.Tag.ToString
                 Case "&Save", "Cu&t", "&Paste", "New Family", "Create", "NewVendor"
                     Item.Enabled = Not Deny
             End Select
@@ -1083,11 +1075,11 @@ Partial Public Class ShellLayoutViewPresenter
 
     Private Sub OnPaste(ByVal sender As Object, ByVal e As EventArgs)
         Dim clipboardType As Type = GetType(System.String)
-        Dim shell As System.Windows.Forms.UserControl = CType(Me.View, System.Windows.Forms.UserControl)
+        Dim shell As System.Windows.Forms.UserControl = Me.View
         Dim acctyp As TALMEBEX.Infrastructure.Control.AcceptedType
         Dim ctr As System.Windows.Forms.Control = Me.DetermineActiveControl
         Dim pasteOK As Boolean = True
-        Dim decimalTotDigits As Byte = 0
+        Dim additionalCheck As Byte = 0
         ' Only a TextBox outside a WICDateTimePicker is checked. A TextBox inside one is never
         ' pasted into, and any other control gets a plain String paste with no check.
         If TypeOf (ctr) Is System.Windows.Forms.TextBox AndAlso Not TypeOf (ctr.Parent) Is TALMEBEX.Infrastructure.Control.WICDateTimePicker Then
@@ -1103,24 +1095,24 @@ Partial Public Class ShellLayoutViewPresenter
             Else
                 ' A form not derived from one of the four base classes falls to Case Else and
                 ' pastes as String with no character check.
-                acctyp = 0
+                acctyp = TALMEBEX.Infrastructure.Control.AcceptedType.WeakString
             End If
-            ' Codes 3 and 9 paste as Decimal, with 9 also passing 1 as decimalTotDigits. Code 5
-            ' pastes as Byte, 1 as Int32 and 2 as Int16. No character check is made here for these
-            ' codes.
+            ' Decimal and DecimalNoPeriod paste as Decimal, DecimalNoPeriod also passing 1 as
+            ' additionalCheck. Byte pastes as Byte, Integer as Int32 and Short as Int16. No character
+            ' check is made here for these types.
             Select Case acctyp
-                Case 3 'Decimal
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.Decimal
                     clipboardType = GetType(System.Decimal)
-                Case 9 'Decimal
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.DecimalNoPeriod
                     clipboardType = GetType(System.Decimal)
-                    decimalTotDigits = 1
-                Case 5 'Integer
+                    additionalCheck = 1
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.Byte
                     clipboardType = GetType(System.Byte)
-                Case 1 'Integer
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.Integer
                     clipboardType = GetType(System.Int32)
-                Case 2
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.Short
                     clipboardType = GetType(System.Int16)
-                Case 7 'Alphanumeric
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.AlphaNumeric
                     ' Every character must be a letter or digit, so "AB-12" is refused. An empty
                     ' clipboard passes.
                     Dim CompareText As Char() = Clipboard.GetText.ToCharArray()
@@ -1130,7 +1122,7 @@ Partial Public Class ShellLayoutViewPresenter
                             Exit For
                         End If
                     Next
-                Case 10  ' Regular Character
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.RegularCharacter
                     Dim CompareText As Char() = Clipboard.GetText.ToCharArray()
                     For z As Integer = 0 To CompareText.Length - 1
                         Dim tmpChar As Char = CompareText(z)
@@ -1147,7 +1139,7 @@ Partial Public Class ShellLayoutViewPresenter
                         End If
                     Next
                     clipboardType = GetType(System.String)
-                Case 11 'No pipes or double qoutes
+                Case TALMEBEX.Infrastructure.Control.AcceptedType.NoPipesOrQuotes
                     Dim CompareText As Char() = Clipboard.GetText.ToCharArray()
                     For z As Integer = 0 To CompareText.Length - 1
                         Dim tmpChar As Char = CompareText(z)
@@ -1176,7 +1168,7 @@ Partial Public Class ShellLayoutViewPresenter
 
         ' A refused paste does nothing and shows no message.
         If pasteOK Then
-            EditPaste(clipboardType, decimalTotDigits)
+            EditPaste(clipboardType, additionalCheck)
         End If
     End Sub
 #End Region
@@ -1248,8 +1240,8 @@ Partial Public Class ShellLayoutViewPresenter
     End Sub
     <CommandHandler("Reset Card Reader")> _
     Private Sub OnCardReset(ByVal sender As Object, ByVal e As EventArgs)
-        Dim MethodServiceInstance As SystemParameterController.Interface.Services.ISystemParameterService = WorkItem.Services.Get(Of SystemParameterController.Interface.Services.ISystemParameterService)()
-        Dim SystemName As SystemParameterController.Interface.BusinessEntities.cSystemParameter = MethodServiceInstance.GetSystemParameter("System.SystemName")
+        Dim sysParamService As SystemParameterController.Interface.Services.ISystemParameterService = WorkItem.Services.Get(Of SystemParameterController.Interface.Services.ISystemParameterService)()
+        Dim SystemName As SystemParameterController.Interface.BusinessEntities.cSystemParameter = sysParamService.GetSystemParameter("System.SystemName")
         Dim strSystemName As String = "the system"
         If Not (String.IsNullOrWhiteSpace(SystemName.CharacterValue)) Then
             strSystemName = SystemName.CharacterValue
@@ -1274,19 +1266,18 @@ Partial Public Class ShellLayoutViewPresenter
     Public Sub OnChangeClinic(ByVal sender As Object, ByVal e As EventArgs)
 
         Dim ea As New EventArgs(Of Boolean)(True)
-        Dim eaEndProc As New EventArgs(Of Boolean)(True)
         ' StartProcess and EndProcess bracket the whole command. An exception thrown in between
         ' skips EndProcess.
         StartProcess()
         RaiseEvent CloseYourView(Me, ea)
-        If ea.Data AndAlso eaEndProc.Data Then
+        If ea.Data Then
             Dim clinicForm As TALMEBEX.Infrastructure.Library.ChangeClinic = _
                 WorkItem.SmartParts.AddNew(Of TALMEBEX.Infrastructure.Library.ChangeClinic)()
             clinicForm.StartPosition = FormStartPosition.CenterScreen
             If clinicForm.ShowDialog.Equals(DialogResult.OK) Then
-                Dim ea2 As New EventArgs(Of String)(_currentBusinessArea)
-                RaiseEvent ClinicChanged(Me, ea2)
-                If String.IsNullOrEmpty(ea2.Data) Then
+                Dim clinicChangedArgs As New EventArgs(Of String)(_currentBusinessArea)
+                RaiseEvent ClinicChanged(Me, clinicChangedArgs)
+                If String.IsNullOrEmpty(clinicChangedArgs.Data) Then
                     _currentBusinessArea = Nothing
                 End If
             Else

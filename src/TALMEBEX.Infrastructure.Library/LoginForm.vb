@@ -309,19 +309,19 @@ Public Class LoginForm
             End If
         End If
 
-        Dim isOffLine As Boolean = _connected 'default to the current
+        Dim isConnected As Boolean = _connected 'default to the current
         ' This is computed exactly like isConnected in Authenticate(sender), so the token is only
         ' compared when that value is true.
         If _connected Then
-            isOffLine = Not Me.chkConnect.Checked
+            isConnected = Not Me.chkConnect.Checked
         Else
             'not currently connected to remote host. get connection to be used from check of connect box.
-            isOffLine = Me.chkConnect.Checked
+            isConnected = Me.chkConnect.Checked
         End If
 
         If Not changed AndAlso _toUseToken Then
 
-            If isOffLine Then
+            If isConnected Then
                 If Not String.IsNullOrEmpty(_prevToken) OrElse Not String.IsNullOrEmpty(Me.txtToken.Text) Then
                     If Not String.IsNullOrEmpty(_prevToken) AndAlso Not String.IsNullOrEmpty(Me.txtToken.Text) Then
                         If Not _prevToken.Trim.Equals(Me.txtToken.Text.Trim) Then
@@ -423,20 +423,20 @@ Public Class LoginForm
                 Me.SaveApplicationSettings()
             End If
 
-            Dim create As Boolean = False
+            Dim canContinue As Boolean = False
 
             'to continue, make sure user name and pw are not blank / changed and authenticate.
             If Not _authenticationAttempted.HasValue Then
                 Me.Authenticate(sender)
-                create = _authenticationAttempted.HasValue AndAlso _authenticationAttempted.Value > 0
+                canContinue = _authenticationAttempted.HasValue AndAlso _authenticationAttempted.Value > 0
             Else
                 ' The presenter result -7 is also accepted, but only when an authentication result
                 ' is already held; a fresh attempt in the branch above needs a value above zero.
-                create = ((_authenticationAttempted.Value > 0) OrElse (_authenticationAttempted.Value = -7))
+                canContinue = ((_authenticationAttempted.Value > 0) OrElse (_authenticationAttempted.Value = -7))
 
             End If
 
-            If create Then
+            If canContinue Then
                 Dim readyToLog As Boolean = cboClinicList.SelectedItem IsNot Nothing
 
                 Dim password As String = txtPassword.Text.Trim
@@ -458,15 +458,15 @@ Public Class LoginForm
                 End If
 
                 If readyToLog Then
-                    Dim clinicList As cStaffClinics = cboClinicList.SelectedItem
-                    Dim message As String = _presenter.UnlockClinic(clinicList.FFLocalAgencyID, clinicList.FFClinicID)
+                    Dim selectedClinic As cStaffClinics = cboClinicList.SelectedItem
+                    Dim message As String = _presenter.UnlockClinic(selectedClinic.FFLocalAgencyID, selectedClinic.FFClinicID)
 
 
                     ' "Ready" is the only success value; any other text is shown as the error.
                     If message.Equals("Ready") Then
 
 
-                        If _presenter.SaveUserApplicationSettings(txtUserID.Text.Trim, password, clinicList, _connected OrElse chkConnect.Checked) Then
+                        If _presenter.SaveUserApplicationSettings(txtUserID.Text.Trim, password, selectedClinic, _connected OrElse chkConnect.Checked) Then
                             ' The form is hidden right away; DoEvents lets the hide be processed
                             ' before closing proceeds.
                             Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -528,16 +528,16 @@ Public Class LoginForm
 
         Dim enable As Boolean = Not String.IsNullOrWhiteSpace(txtUserID.Text) AndAlso Not String.IsNullOrWhiteSpace(txtPassword.Text)
 
-        Dim isOffLine As Boolean = _connected 'default to the current
+        Dim isConnected As Boolean = _connected 'default to the current
         If _connected Then
-            isOffLine = Not Me.chkConnect.Checked
+            isConnected = Not Me.chkConnect.Checked
         Else
             'not currently connected to remote host. get connection to be used from check of connect box.
-            isOffLine = Me.chkConnect.Checked
+            isConnected = Me.chkConnect.Checked
         End If
 
         If _toUseToken Then
-            If isOffLine Then
+            If isConnected Then
                 ' The token is required only when the effective host is the connected one,
                 ' matching Authenticate(sender).
                 enable = enable AndAlso Not String.IsNullOrWhiteSpace(txtToken.Text)
@@ -654,7 +654,6 @@ Public Class LoginForm
         txtToken.Text = String.Empty
         _prevPassword = String.Empty
         _prevToken = String.Empty
-        _prevToken = String.Empty
     End Sub
 
     Public Sub EnableChangePasswordLink(ByVal enable As Boolean) Implements ILoginView.EnableChangePasswordLink
@@ -666,11 +665,11 @@ Public Class LoginForm
     Public Sub EnableLoginButton(ByVal enable As Boolean) Implements ILoginView.EnableLoginButton
         ' A clinic selection is always required. With the panel open, both new password boxes must
         ' be non-empty, and whitespace counts as content here.
-        Dim flag As Boolean = enable AndAlso Not cboClinicList.SelectedValue Is Nothing
+        Dim canLogOn As Boolean = enable AndAlso Not cboClinicList.SelectedValue Is Nothing
         If pnlChangePassword.Visible Then
-            flag = flag AndAlso Not String.IsNullOrEmpty(txtNewPassword.Text) AndAlso Not String.IsNullOrEmpty(txtConfirmNewPassword.Text)
+            canLogOn = canLogOn AndAlso Not String.IsNullOrEmpty(txtNewPassword.Text) AndAlso Not String.IsNullOrEmpty(txtConfirmNewPassword.Text)
         End If
-        btnLogon.Enabled = flag
+        btnLogon.Enabled = canLogOn
         ' Cancel is re-enabled here after Authenticate(sender) disabled it before calling the
         ' presenter.
         btnCancel.Enabled = True
@@ -810,7 +809,7 @@ Public Class LoginForm
         Dim readFile As FileStream = Nothing
         Dim readStream As StreamReader = Nothing
         Dim readDecryptedText As String = ""
-        Dim t As CryptTool = New CryptTool()
+        Dim cryptTool As CryptTool = New CryptTool()
         Try
 
             readFile = New FileStream(filepath, FileMode.Open)
@@ -818,7 +817,7 @@ Public Class LoginForm
                 readStream = New StreamReader(readFile)
 
                 Dim dataToRead As String = readStream.ReadToEnd()
-                readDecryptedText = t.Decrypt(dataToRead)
+                readDecryptedText = cryptTool.Decrypt(dataToRead)
 
             End If
 
@@ -843,9 +842,9 @@ Public Class LoginForm
 
         If Not _presenter Is Nothing Then
             If Not _presenter.ApplicationSettingsData Is Nothing Then
-                Dim flag As Boolean = rdoConnected.Checked
+                Dim connectedMode As Boolean = rdoConnected.Checked
 
-                Dim data = _presenter.GetStaffClinics(flag)
+                Dim data = _presenter.GetStaffClinics(connectedMode)
 
                 bsAgencies.DataSource = data
                 ' The clinic source is chained to the agency source through "Clinics", so the
@@ -1031,16 +1030,16 @@ Public Class LoginForm
         ' The mode is re-read from the presenter, so radio button changes made in this unsaved
         ' session are dropped.
         _connected = _presenter.GetCurrentConnectionMode()
-        Dim isOffLine As Boolean = _connected 'default to the current
+        Dim isConnected As Boolean = _connected 'default to the current
         If _connected Then
-            isOffLine = Not Me.chkConnect.Checked
+            isConnected = Not Me.chkConnect.Checked
         Else
             'not currently connected to remote host. get connection to be used from check of connect box.
-            isOffLine = Me.chkConnect.Checked
+            isConnected = Me.chkConnect.Checked
         End If
-        SetLogonScreen(isOffLine)
+        SetLogonScreen(isConnected)
         Me.SetMode(_connected)
-        If Not _toUseToken OrElse Not isOffLine Then
+        If Not _toUseToken OrElse Not isConnected Then
             _presenter.ResetLogin("Ready", True)
         Else
             _presenter.ResetLogin("Enter User ID, Password and Token", True)
@@ -1059,15 +1058,15 @@ Public Class LoginForm
         pnlApplicationSettings.Visible = False
         Me.SaveApplicationSettings()
 
-        Dim isOffLine As Boolean = _connected 'default to the current
+        Dim isConnected As Boolean = _connected 'default to the current
         If _connected Then
-            isOffLine = Not Me.chkConnect.Checked
+            isConnected = Not Me.chkConnect.Checked
         Else
             'not currently connected to remote host. get connection to be used from check of connect box.
-            isOffLine = Me.chkConnect.Checked
+            isConnected = Me.chkConnect.Checked
         End If
 
-        If Not _toUseToken OrElse Not isOffLine Then
+        If Not _toUseToken OrElse Not isConnected Then
             _presenter.ResetLogin("Ready", True)
         Else
             _presenter.ResetLogin("Enter User ID, Password and Token", True)
@@ -1193,14 +1192,14 @@ Public Class LoginForm
             Me.BindLAandClinic()
 
             ' With SetMode(True) below, this equals the effective connected flag.
-            Dim isOffLine As Boolean = Not chkConnect.Checked
+            Dim isConnected As Boolean = Not chkConnect.Checked
 
-            SetLogonScreen(isOffLine)
+            SetLogonScreen(isConnected)
             Me.SetMode(True)
 
             If Not _presenter Is Nothing Then
 
-                If Not _toUseToken OrElse Not isOffLine Then
+                If Not _toUseToken OrElse Not isConnected Then
                     _presenter.ResetLogin("Enter User ID and Password", True)
                 Else
                     _presenter.ResetLogin("Enter User ID, Password and Token", True)
@@ -1220,13 +1219,13 @@ Public Class LoginForm
             Me.BindLAandClinic()
 
             ' With SetMode(False) below, this equals the effective connected flag.
-            Dim isOffLine As Boolean = chkConnect.Checked
+            Dim isConnected As Boolean = chkConnect.Checked
 
-            SetLogonScreen(isOffLine)
+            SetLogonScreen(isConnected)
             Me.SetMode(False)
             If Not _presenter Is Nothing Then
 
-                If Not _toUseToken OrElse Not isOffLine Then
+                If Not _toUseToken OrElse Not isConnected Then
                     _presenter.ResetLogin("Enter User ID and Password", True)
                 Else
                     _presenter.ResetLogin("Enter User ID, Password and Token", True)

@@ -219,7 +219,7 @@ Public Class LoginViewPresenter
 
     Public Function Authenticate(ByVal userName As String, ByVal password As String, ByVal useToken As Boolean, ByVal token As String, ByVal connected As Boolean, ByVal authenticationType As String) As Integer
         Dim retValue As Integer
-        Dim vn As Integer
+        Dim versionNr As Integer
         Try
             ' An item ID can be added only once, so the previous "Connected" value is removed
             ' before the new one is stored on this work item.
@@ -288,10 +288,10 @@ Public Class LoginViewPresenter
                     ' The result packs three fields. Bit 24 is the expiry-warning flag, bits 8 to
                     ' 23 hold the days left (16776960 is 0xFFFF00), and bits 0 to 7 hold the
                     ' version number. For example, 16780803 = 16777216 + 14*256 + 3 gives warning
-                    ' 1, 14 days and vn 3.
+                    ' 1, 14 days and version 3.
                     warning = (loginUserResult And 16777216) >> 24
                     daysTilExpire = (loginUserResult And 16776960) >> 8
-                    vn = loginUserResult And 255
+                    versionNr = loginUserResult And 255
                     ' The expiry warning appears only when an authentication type is given that is
                     ' not "A" (any case), the login is connected, and the warning bit is set.
                     If authenticationType IsNot Nothing Then
@@ -322,9 +322,9 @@ Public Class LoginViewPresenter
 
                     ' The cached clinic list is used first. The server is asked only when nothing
                     ' is cached for this user.
-                    _loginEntity = _authenticationService.GetStaffClinics(userName.Trim(), connected, vn)
+                    _loginEntity = _authenticationService.GetStaffClinics(userName.Trim(), connected, versionNr)
                     If _loginEntity Is Nothing Then
-                        GetClinics(userName.Trim(), connected, vn)
+                        GetClinics(userName.Trim(), connected, versionNr)
                     End If
                     View.BindData()
                     View.EnableChangePasswordLink(True)
@@ -378,7 +378,7 @@ Public Class LoginViewPresenter
     Public Function Authenticate(ByVal userName As String, ByVal authenticationType As String) As Integer
         Const connected As Boolean = True
         Dim retValue As Integer
-        Dim vn As Integer
+        Dim versionNr As Integer
         Try
             If _workitem.Items.Contains("Connected") Then
                 _workitem.Items.Remove(_workitem.Items("Connected"))
@@ -413,7 +413,7 @@ Public Class LoginViewPresenter
                     msg = "Password is expired"
                 Case Else
                     loginSuccessful = True
-                    vn = loginUserResult And 255
+                    versionNr = loginUserResult And 255
             End Select
             Select Case loginSuccessful
                 Case True
@@ -422,9 +422,9 @@ Public Class LoginViewPresenter
                     Application.DoEvents()
                     CType(View, LoginForm).Cursor = Cursors.WaitCursor
 
-                    _loginEntity = _authenticationService.GetStaffClinics(userName.Trim(), connected, vn)
+                    _loginEntity = _authenticationService.GetStaffClinics(userName.Trim(), connected, versionNr)
                     If _loginEntity Is Nothing Then
-                        GetClinics(userName.Trim(), connected, vn)
+                        GetClinics(userName.Trim(), connected, versionNr)
                     End If
                     View.BindData()
 
@@ -456,7 +456,7 @@ Public Class LoginViewPresenter
     ''' </summary>
     Public Function Authenticate(ByVal userName As String, ByVal password As String, ByVal connected As Boolean, ByVal authenticationType As String) As Integer
         Dim retValue As Integer
-        Dim vn As Integer
+        Dim versionNr As Integer
         Try
             If _workitem.Items.Contains("Connected") Then
                 _workitem.Items.Remove(_workitem.Items("Connected"))
@@ -503,10 +503,10 @@ Public Class LoginViewPresenter
                     Dim daysTilExpire As Int32
                     ' Same packing as the token overload: bit 24 is the warning, bits 8 to 23 the
                     ' days and bits 0 to 7 the version. For example, 16777216 + 2*256 + 1 gives
-                    ' warning 1, 2 days and vn 1.
+                    ' warning 1, 2 days and version 1.
                     warning = (loginUserResult And 16777216) >> 24
                     daysTilExpire = (loginUserResult And 16776960) >> 8
-                    vn = loginUserResult And 255
+                    versionNr = loginUserResult And 255
                     If authenticationType IsNot Nothing Then
                         If Not authenticationType.Equals("A", StringComparison.CurrentCultureIgnoreCase) Then
                             If connected AndAlso warning = 1 Then
@@ -532,9 +532,9 @@ Public Class LoginViewPresenter
                     Application.DoEvents()
                     CType(View, LoginForm).Cursor = Cursors.WaitCursor
 
-                    _loginEntity = _authenticationService.GetStaffClinics(userName.Trim(), connected, vn)
+                    _loginEntity = _authenticationService.GetStaffClinics(userName.Trim(), connected, versionNr)
                     If _loginEntity Is Nothing Then
-                        GetClinics(userName.Trim(), connected, vn)
+                        GetClinics(userName.Trim(), connected, versionNr)
                     End If
                     View.BindData()
                     View.EnableChangePasswordLink(True)
@@ -626,23 +626,23 @@ Public Class LoginViewPresenter
         If Not srvLd Is Nothing Then
 
             ' Translate server entity to client entity.
-            Dim srvClinicEntityTranslator As New LoginDatasetTranslator
-            Dim clientLdTranslator As New StaffClinicsTranslator
-            Dim clientrLTranslator As New StaffRolesTranslator
-            Dim srvltranslator As New StaffRoleUnitPermissionsTranslator
+            Dim loginDatasetTranslator As New LoginDatasetTranslator
+            Dim staffClinicsTranslator As New StaffClinicsTranslator
+            Dim staffRolesTranslator As New StaffRolesTranslator
+            Dim permissionsTranslator As New StaffRoleUnitPermissionsTranslator
 
-            _translator.RegisterEntityTranslator(srvClinicEntityTranslator)
-            _translator.RegisterEntityTranslator(srvltranslator)
-            _translator.RegisterEntityTranslator(clientLdTranslator)
-            _translator.RegisterEntityTranslator(clientrLTranslator)
+            _translator.RegisterEntityTranslator(loginDatasetTranslator)
+            _translator.RegisterEntityTranslator(permissionsTranslator)
+            _translator.RegisterEntityTranslator(staffClinicsTranslator)
+            _translator.RegisterEntityTranslator(staffRolesTranslator)
 
             _loginEntity = _translator.Translate(Of cLoginDatasetEntity)(srvLd)
             _loginEntity.Connected = connected
             _loginEntity.VersionNr = versionNr
-            _translator.RemoveEntityTranslator(srvClinicEntityTranslator)
-            _translator.RemoveEntityTranslator(srvltranslator)
-            _translator.RemoveEntityTranslator(clientLdTranslator)
-            _translator.RemoveEntityTranslator(clientrLTranslator)
+            _translator.RemoveEntityTranslator(loginDatasetTranslator)
+            _translator.RemoveEntityTranslator(permissionsTranslator)
+            _translator.RemoveEntityTranslator(staffClinicsTranslator)
+            _translator.RemoveEntityTranslator(staffRolesTranslator)
             _authenticationService.CacheStaffClinics(userName.Trim(), _loginEntity)
 
 
@@ -672,11 +672,11 @@ Public Class LoginViewPresenter
     ''' </summary>
     Public Function GetClinic(ByVal Id As Guid) As cStaffClinics
         Dim retValue As cStaffClinics = Nothing
-        Dim ht As New Hashtable()
-        ht.Add("Cln_ID", Id)
+        Dim criteria As New Hashtable()
+        criteria.Add("Cln_ID", Id)
         Dim staffC As cLoginDatasetEntity = _authenticationService.GetStaffClinics()
         If staffC IsNot Nothing Then
-            retValue = staffC.cStaffClinicsList.FindFirstInTheList(ht)
+            retValue = staffC.cStaffClinicsList.FindFirstInTheList(criteria)
         End If
         Return retValue
     End Function
@@ -871,7 +871,7 @@ Public Class LoginViewPresenter
     ''' six keys must be in the cache or the lookup throws.
     ''' </summary>
     Public Function EnsurePasswordStrength(ByVal password As String) As Boolean
-        Dim PasswordFineTune As Boolean = True
+        Dim isStrong As Boolean = True
 
         ' Read from Cache.  
         Dim passwordconfigSettings As Dictionary(Of String, Int32)
@@ -916,32 +916,32 @@ Public Class LoginViewPresenter
                 Select Case True
 
                     Case (upper < minUpper)
-                        PasswordFineTune = False
+                        isStrong = False
                         View.ShowMessage([String].Format("Password must have a minimum of {0} upper case character(s)", minUpper.ToString()))
                     Case (lower < minLower)
-                        PasswordFineTune = False
+                        isStrong = False
                         View.ShowMessage([String].Format("Password must have a minimum of {0} lower case character(s)", minLower.ToString()))
                     Case (numeral < minNum)
-                        PasswordFineTune = False
+                        isStrong = False
                         View.ShowMessage([String].Format("Password must have a minimum of {0} numeric character(s)", minNum.ToString()))
                     Case (special < minSChar)
-                        PasswordFineTune = False
+                        isStrong = False
                         View.ShowMessage([String].Format("Password must have a minimum of {0} special character(s)", minSChar.ToString()))
                 End Select
 
             Else
-                PasswordFineTune = False
+                isStrong = False
                 View.ShowMessage([String].Format("Password must be a minimum of {0} and a maximum of {1} character(s)", minChar.ToString(), maxChar.ToString()))
 
             End If
         Else
 
-            PasswordFineTune = False
+            isStrong = False
             View.ShowMessage("Unable to read password parameters")
 
 
         End If
-        Return PasswordFineTune
+        Return isStrong
 
     End Function
 
@@ -1058,7 +1058,7 @@ Public Class LoginViewPresenter
                 ' returned.
                 _authenticationService.CacheAppSettings(usrAppSettings)
 
-                Dim appSettingsEntity As New cActiveSessionDatasetEntity
+                Dim activeSessionDataset As New cActiveSessionDatasetEntity
                 Dim appSess As New cActiveSession()
                 appSess.ID = sessionID
                 appSess.Cln_ID = item.Cln_ID
@@ -1069,16 +1069,16 @@ Public Class LoginViewPresenter
 
                 appSess.StfP_ID = item.StfP_ID
 
-                appSettingsEntity.cActiveSessionList.Add(appSess)
+                activeSessionDataset.cActiveSessionList.Add(appSess)
                 Dim activeSessionDatasetTranslator As New ActiveSessionDatasetTranslator
-                Dim activeSession As New ActiveSessionTranslator
+                Dim activeSessionTranslator As New ActiveSessionTranslator
                 ' Translators are registered only for this one translation and removed afterwards,
                 ' so the shared translator service is left as it was found.
                 _translator.RegisterEntityTranslator(activeSessionDatasetTranslator)
-                _translator.RegisterEntityTranslator(activeSession)
-                _securityService.SaveActiveSession(_translator.Translate(Of TALMEBEX.Services.Security.BusinessObjects.ActiveSessionDatasetEntity)(appSettingsEntity))
+                _translator.RegisterEntityTranslator(activeSessionTranslator)
+                _securityService.SaveActiveSession(_translator.Translate(Of TALMEBEX.Services.Security.BusinessObjects.ActiveSessionDatasetEntity)(activeSessionDataset))
                 _translator.RemoveEntityTranslator(activeSessionDatasetTranslator)
-                _translator.RemoveEntityTranslator(activeSession)
+                _translator.RemoveEntityTranslator(activeSessionTranslator)
 
                 If _workitem.RootWorkItem.Items.Contains("SessionID") Then
                     _workitem.RootWorkItem.Items.Remove(_workitem.RootWorkItem.Items("SessionID"))
@@ -1240,7 +1240,6 @@ Public Class LoginViewPresenter
 
                 ' The connection strings are rewritten only offline and only when the cache was
                 ' changed, so an unchanged offline start leaves the config file untouched.
-                Dim vm As New LoginViewPresenter
                 ChangeConnectionStrings(appSettings.DisconnectedServer, appSettings.SynchFFLAId, appSettings.SynchFFClinicId)
 
             End If
@@ -1313,11 +1312,11 @@ Public Class LoginViewPresenter
             If (itm.Name.EndsWith("Entities", StringComparison.CurrentCultureIgnoreCase)) Then
                 item = itm.ConnectionString
                 ''Connection is like Data Source=localhost\;Initial Catalog=WIC_01_001;Integrated Security=True;multipleactiveresultsets=true;integrated security=SSPI"
-                Dim i As Int32 = item.IndexOf("data source", StringComparison.CurrentCultureIgnoreCase)
-                Dim j As Int32 = item.IndexOf(";multipleactiveresultsets", StringComparison.CurrentCultureIgnoreCase)
-                Dim s As String = item.Substring(i, j - i)
+                Dim dataSourceStart As Int32 = item.IndexOf("data source", StringComparison.CurrentCultureIgnoreCase)
+                Dim dataSourceEnd As Int32 = item.IndexOf(";multipleactiveresultsets", StringComparison.CurrentCultureIgnoreCase)
+                Dim dataSourcePart As String = item.Substring(dataSourceStart, dataSourceEnd - dataSourceStart)
                 Dim connectionStr As String = String.Empty
-                Dim connectionStrings() As String = s.Split(";"c)
+                Dim connectionStrings() As String = dataSourcePart.Split(";"c)
                 If (localAgencyNumber <> 0) Then
                     Dim conStr As String
                     conStr = connectionStrings(1)
@@ -1325,7 +1324,7 @@ Public Class LoginViewPresenter
                         conStr = "Initial Catalog=WIC"
                     End If
                     connectionStr = crpt.GetAutoGeneratedWICConnectSting(serverName.Trim, conStr, localAgencyNumber, clinicNumber)
-                    item = item.Replace(s, connectionStr)
+                    item = item.Replace(dataSourcePart, connectionStr)
                 Else
 
 
@@ -1337,8 +1336,8 @@ Public Class LoginViewPresenter
                         Dim posBs As Int32 = conStr.IndexOf("\"c)
                         If posBs < 0 Then posBs = conStr.Length
                         Dim server As String = conStr.Substring(posEq + 1, posBs - posEq - 1)
-                        connectionStr = s.Replace(server, serverName)
-                        item = item.Replace(s, connectionStr)
+                        connectionStr = dataSourcePart.Replace(server, serverName)
+                        item = item.Replace(dataSourcePart, connectionStr)
                     End If
 
 
@@ -1460,7 +1459,6 @@ Public Class LoginViewPresenter
         Dim path As String = "MPSCWIC.SynchronizationClient.Startup.exe.config"
 
         Dim xmlDoc As New XmlDocument()
-        xmlDoc = New XmlDocument
         ' With no resolver, external DTDs and entities in the file are not fetched.
         xmlDoc.XmlResolver = Nothing
 
@@ -1470,22 +1468,22 @@ Public Class LoginViewPresenter
         Try
 
             xmlDoc.Load(path)
-            Dim p As XmlNode = xmlDoc.SelectSingleNode("//configuration/appSettings").SelectSingleNode("add[@key='DBBackupTimeout']")
-            If (p IsNot Nothing) Then
+            Dim backupTimeoutNode As XmlNode = xmlDoc.SelectSingleNode("//configuration/appSettings").SelectSingleNode("add[@key='DBBackupTimeout']")
+            If (backupTimeoutNode IsNot Nothing) Then
                 Dim result As Integer = 0
                 ' A non-numeric value falls back to 180 for the backup timeout and 10 for max
                 ' connections. A missing node adds no key.
-                If Integer.TryParse(p.Attributes("value").InnerText, result) = False Then
+                If Integer.TryParse(backupTimeoutNode.Attributes("value").InnerText, result) = False Then
                     ''Set Default to 180 minutes
                     result = 180
                 End If
                 _syncConfig.Add("DBBackupTimeout", result)
             End If
 
-            Dim p1 As XmlNode = xmlDoc.SelectSingleNode("//configuration/system.net/connectionManagement/add")
-            If (p1 IsNot Nothing) Then
+            Dim maxConnectionNode As XmlNode = xmlDoc.SelectSingleNode("//configuration/system.net/connectionManagement/add")
+            If (maxConnectionNode IsNot Nothing) Then
                 Dim result As Integer = 0
-                If Integer.TryParse(p1.Attributes("maxconnection").InnerText, result) = False Then
+                If Integer.TryParse(maxConnectionNode.Attributes("maxconnection").InnerText, result) = False Then
                     ''Set Default to 10 connections
                     result = 10
                 End If
@@ -1509,18 +1507,17 @@ Public Class LoginViewPresenter
         If (timeout <> 0 OrElse connection <> 0) Then
             Dim path As String = "MPSCWIC.SynchronizationClient.Startup.exe.config"
             Dim xmlDoc As New XmlDocument()
-            xmlDoc = New XmlDocument
             xmlDoc.XmlResolver = Nothing
             Try
                 xmlDoc.Load(path)
-                Dim p As XmlNode = xmlDoc.SelectSingleNode("//configuration/appSettings").SelectSingleNode("add[@key='DBBackupTimeout']")
-                If (p IsNot Nothing AndAlso timeout <> 0) Then
-                    p.Attributes("value").InnerText = timeout.ToString
+                Dim backupTimeoutNode As XmlNode = xmlDoc.SelectSingleNode("//configuration/appSettings").SelectSingleNode("add[@key='DBBackupTimeout']")
+                If (backupTimeoutNode IsNot Nothing AndAlso timeout <> 0) Then
+                    backupTimeoutNode.Attributes("value").InnerText = timeout.ToString
                 End If
 
-                Dim p1 As XmlNode = xmlDoc.SelectSingleNode("//configuration/system.net/connectionManagement/add")
-                If (p1 IsNot Nothing AndAlso connection <> 0) Then
-                    p1.Attributes("maxconnection").InnerText = connection.ToString
+                Dim maxConnectionNode As XmlNode = xmlDoc.SelectSingleNode("//configuration/system.net/connectionManagement/add")
+                If (maxConnectionNode IsNot Nothing AndAlso connection <> 0) Then
+                    maxConnectionNode.Attributes("maxconnection").InnerText = connection.ToString
                 End If
                 xmlDoc.Save(path)
             Catch ex As IO.FileNotFoundException

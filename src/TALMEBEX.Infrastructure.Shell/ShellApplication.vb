@@ -42,14 +42,13 @@ Public Class ShellApplication
     ''' The logon's password rules read the six System.Password... parameters from this cache.
     ''' </summary>
     Private Sub CachePasswordParams()
-        Dim parameters As ISystemParameterService = RootWorkItem.Services.Get(Of ISystemParameterService)()
+        Dim parameterService As ISystemParameterService = RootWorkItem.Services.Get(Of ISystemParameterService)()
         Dim values As New Dictionary(Of String, Int32)
         For Each name As String In {"MinimumNumberofCharacters", "MaximumNumberofCharacters", "MinimumNumberofLowerCharacters",
                                     "MinimumNumberofUpperCharacters", "MinimumNumberofSpecialCharacters", "MinimumNumberofNumericCharacters"}
-            values.Add("System.Password" & name, CInt(parameters.GetSystemParameter("System.Password" & name).NumericValue))
+            values.Add("System.Password" & name, CInt(parameterService.GetSystemParameter("System.Password" & name).NumericValue))
         Next
-        Dim cache As ICacheManager = CacheFactory.GetCacheManager("PasswordParams")
-        cache.Add("Data", values)
+        CacheFactory.GetCacheManager("PasswordParams").Add("Data", values)
     End Sub
 
 End Class

@@ -140,37 +140,35 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
             For Each s In targets
                 Select Case s.Where
                     Case ThreadOption.Background
-                        Dim sub1 = s
                         ThreadPool.QueueUserWorkItem(Sub(state)
                                                          Try
-                                                             Builder.Invoke(sub1.Method, sub1.Target, args)
+                                                             Builder.Invoke(s.Method, s.Target, args)
                                                          Catch ex As Exception
                                                              Trace.WriteLine("Background subscriber of '" & topic & "' failed: " & ex.ToString())
                                                          End Try
                                                      End Sub)
                     Case ThreadOption.UserInterface
                         If s.Context IsNot Nothing AndAlso s.ThreadId <> Thread.CurrentThread.ManagedThreadId Then
-                            Dim sub1 = s
                             Dim failure As Exception = Nothing
                             s.Context.Send(Sub(state)
                                                Try
-                                                   Builder.Invoke(sub1.Method, sub1.Target, args)
+                                                   Builder.Invoke(s.Method, s.Target, args)
                                                Catch ex As Exception
                                                    failure = ex
                                                End Try
                                            End Sub, Nothing)
                             If failure IsNot Nothing Then errors.Add(failure)
                         Else
-                            Call1(s, args, errors)
+                            InvokeSubscriber(s, args, errors)
                         End If
                     Case Else
-                        Call1(s, args, errors)
+                        InvokeSubscriber(s, args, errors)
                 End Select
             Next
             If errors.Count > 0 Then Throw New EventTopicException(topic, errors)
         End Sub
 
-        Private Shared Sub Call1(s As Subscriber, args As Object(), errors As List(Of Exception))
+        Private Shared Sub InvokeSubscriber(s As Subscriber, args As Object(), errors As List(Of Exception))
             Try
                 Builder.Invoke(s.Method, s.Target, args)
             Catch ex As Exception

@@ -83,7 +83,7 @@ Namespace TALMEBEX.Services.Stubs
                 If String.IsNullOrEmpty(user.@Token) Then Return -10
                 If user.@Token <> token.Trim() Then Return -9
             End If
-            If Not user.<Clinic>.Any(Function(a) ClinicStatus(a) = "A") Then Return -2
+            If Not user.<Clinic>.Any(Function(assignment) ClinicStatus(assignment) = "A") Then Return -2
 
             Dim warning As Integer = If(daysLeft <= CInt(_data.@PasswordWarningDays), 1, 0)
             Return (warning << 24) Or (Math.Min(daysLeft, &HFFFF) << 8) Or (CInt(user.@Version) And 255)

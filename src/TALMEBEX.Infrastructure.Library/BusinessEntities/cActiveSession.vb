@@ -91,8 +91,8 @@ Namespace BusinessEntities
         Public Overridable Function CheckIfSaveNeeded() As Boolean
             Dim mustSave As Boolean = False
             If Not mustSave Then
-                For Each wo As cActiveSession In Me._cActiveSessionList
-                    mustSave = wo.CheckIfSaveNeeded()
+                For Each session As cActiveSession In Me._cActiveSessionList
+                    mustSave = session.CheckIfSaveNeeded()
                     If mustSave Then Exit For
                 Next
             End If
