@@ -115,7 +115,7 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
         ' Bindings are cleared before the view is closed.
         PrepareToClose()
 
-        Dim workspace As IWorkspace = Me.WorkItem.Services.Get(Of IWorkspaceLocatorService)().FindContainingWorkspace(Me.WorkItem, CType(Me.View, Object))
+        Dim workspace As IWorkspace = Me.WorkItem.Services.Get(Of IWorkspaceLocatorService)().FindContainingWorkspace(Me.WorkItem, Me.View)
         ' A view not held by any workspace is left open.
         If Not workspace Is Nothing Then
             workspace.Close(Me.View)
@@ -407,11 +407,11 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
         Dim propType As Type = Nothing
         Dim manager As CurrencyManager
 
-        Dim dataGrid As Form = Nothing
+        Dim viewForm As Form = Nothing
         If TypeOf Me.View Is Form Then
-            dataGrid = TryCast(Me.View, Form)
+            viewForm = TryCast(Me.View, Form)
         End If
-        If Not dataGrid Is Nothing Then
+        If Not viewForm Is Nothing Then
             Select Case True
                 Case TypeOf ctl Is DataGridViewTextBoxEditingControl
             End Select
@@ -574,7 +574,6 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
     End Sub
 
     Protected Overridable Sub EditCut()
-        Dim enabled As Boolean = True
         Dim ctl = Me.DetermineActiveControl()
         Select Case True
             Case TypeOf ctl Is TextBox
@@ -590,7 +589,7 @@ Public MustInherit Class Presenter(Of TView) : Implements IDisposable
                     Dim lastText As String = rtb.Text.Substring(rtb.SelectionStart + rtb.SelectionLength)
                     ' The selection reaches the clipboard either way, but the text is removed only
                     ' while the box is enabled and not read only.
-                    If enabled = rtb.Enabled AndAlso Not rtb.ReadOnly Then rtb.Text = firstText + lastText
+                    If rtb.Enabled AndAlso Not rtb.ReadOnly Then rtb.Text = firstText + lastText
                 End If
         End Select
     End Sub

@@ -163,8 +163,7 @@ Public MustInherit Class WorkItemController
     ''' a ready view.
     ''' </summary>
     Public Function CreateView(Of TView)(ByVal id As String) As TView
-        Dim view = WorkItem.SmartParts.AddNew(Of TView)(id)
-        Return view
+        Return WorkItem.SmartParts.AddNew(Of TView)(id)
     End Function
 
     ''' <summary>

@@ -144,9 +144,9 @@ Public Class cLoginDatasetEntity
             ' A clinic's RemoveUnchanged also prunes its own role lists. Clinics that are kept
             ' therefore come back holding only their changed roles.
             If _cStaffClinicsList(i).RemoveUnchanged() Then
-                Dim tmp As cStaffClinics = _cStaffClinicsList(i)
+                Dim removedClinic As cStaffClinics = _cStaffClinicsList(i)
                 _cStaffClinicsList.RemoveAt(i)
-                tmp.Dispose()
+                removedClinic.Dispose()
             Else
                 i = i + 1
                 removedAll = False
@@ -158,9 +158,9 @@ Public Class cLoginDatasetEntity
             ' A deleted row that is still new was never stored, so there is nothing to delete and
             ' it is dropped. Rows that are not new stay so their delete can be saved.
             If _cStaffClinicsDeletedList(i).isNew Then
-                Dim tmp As cStaffClinics = _cStaffClinicsDeletedList(i)
+                Dim removedClinic As cStaffClinics = _cStaffClinicsDeletedList(i)
                 _cStaffClinicsDeletedList.RemoveAt(i)
-                tmp.Dispose()
+                removedClinic.Dispose()
             Else
                 i = i + 1
                 removedAll = False
@@ -170,9 +170,9 @@ Public Class cLoginDatasetEntity
         i = 0
         Do While i <= _cStaffRoleUnitPermissionsList.Count - 1
             If _cStaffRoleUnitPermissionsList(i).RemoveUnchanged() Then
-                Dim tmp As cStaffRoleUnitPermissions = _cStaffRoleUnitPermissionsList(i)
+                Dim removedPermission As cStaffRoleUnitPermissions = _cStaffRoleUnitPermissionsList(i)
                 _cStaffRoleUnitPermissionsList.RemoveAt(i)
-                tmp.Dispose()
+                removedPermission.Dispose()
             Else
                 i = i + 1
                 removedAll = False
@@ -182,9 +182,9 @@ Public Class cLoginDatasetEntity
         i = 0
         Do While i <= _cStaffRoleUnitPermissionsDeletedList.Count - 1
             If _cStaffRoleUnitPermissionsDeletedList(i).isNew Then
-                Dim tmp As cStaffRoleUnitPermissions = _cStaffRoleUnitPermissionsDeletedList(i)
+                Dim removedPermission As cStaffRoleUnitPermissions = _cStaffRoleUnitPermissionsDeletedList(i)
                 _cStaffRoleUnitPermissionsDeletedList.RemoveAt(i)
-                tmp.Dispose()
+                removedPermission.Dispose()
             Else
                 i = i + 1
                 removedAll = False

@@ -431,9 +431,9 @@ Partial Public Class cStaffClinics
         ' one place.
         Do While (i <= _cStaffRolesList.Count - 1)
             If _cStaffRolesList(i).RemoveUnchanged() Then
-                Dim tmp As cStaffRoles = _cStaffRolesList(i)
+                Dim removedRole As cStaffRoles = _cStaffRolesList(i)
                 _cStaffRolesList.RemoveAt(i)
-                tmp.Dispose()
+                removedRole.Dispose()
             Else
                 i = i + 1
                 removedAll = False
@@ -445,9 +445,9 @@ Partial Public Class cStaffClinics
             ' New roles in the deleted list were never stored, so they are dropped and disposed.
             ' The rest stay so their deletes are saved.
             If _cStaffRolesDeletedList(i).isNew Then
-                Dim tmp As cStaffRoles = _cStaffRolesDeletedList(i)
+                Dim removedRole As cStaffRoles = _cStaffRolesDeletedList(i)
                 _cStaffRolesDeletedList.RemoveAt(i)
-                tmp.Dispose()
+                removedRole.Dispose()
             Else
                 i = i + 1
                 removedAll = False

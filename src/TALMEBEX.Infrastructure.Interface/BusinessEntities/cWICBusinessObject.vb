@@ -200,17 +200,14 @@ Namespace BusinessEntities
                     ' Decimal property holding 5, so defaults must be stored in the property's own
                     ' type.
                     If (prop.PropertyType.Name = "Nullable`1") Then
-                        ' Always True, so each "defaultHasValue = (test)" below is just the test
-                        ' itself.
-                        Dim defaultHasValue As Boolean = True
                         'Check if default is set to Nullable and so has no value and the value is also null
-                        If defaultHasValue = (defaultValue Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
+                        If (defaultValue Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
                             'Default was set to null, value is null no further checks needed
                         Else
                             'Default is changed as one of the two cases if false not changed
-                            If defaultHasValue = (defaultValue Is Nothing) Then
+                            If (defaultValue Is Nothing) Then
                                 defaultsChanged = True
-                            ElseIf defaultHasValue = (prop.GetValue(Me) Is Nothing) Then
+                            ElseIf (prop.GetValue(Me) Is Nothing) Then
                                 defaultsChanged = True
                             Else
                                 If Not prop.GetValue(Me).Equals(defaultValue) Then
@@ -224,19 +221,17 @@ Namespace BusinessEntities
                         ' default of "", is unchanged. A default of Nothing with a value of "A" is
                         ' changed. A non-string value against a default of Nothing never counts as
                         ' changed.
-                        Dim defaultHasValue As Boolean = True
-
                         'Check if default is set to Nullable and so has no value and the value is also null
-                        If defaultHasValue = (defaultValue Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
+                        If (defaultValue Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
                             'Default was set to null, value is null no further checks needed
                         Else
                             'Default is changed as one of the two cases if false not changed
-                            If defaultHasValue = (defaultValue Is Nothing) Then
+                            If (defaultValue Is Nothing) Then
                                 'A string value counts as changed only when it is not empty
                                 If TypeOf prop.GetValue(Me) Is String AndAlso Not String.IsNullOrEmpty(CStr(prop.GetValue(Me))) Then
                                     defaultsChanged = True
                                 End If
-                            ElseIf defaultHasValue = (prop.GetValue(Me) Is Nothing) Then
+                            ElseIf (prop.GetValue(Me) Is Nothing) Then
                                 'A string default counts as changed only when it is not empty
                                 If TypeOf defaultValue Is String AndAlso Not String.IsNullOrEmpty(CStr(defaultValue)) Then
                                     defaultsChanged = True
@@ -298,15 +293,14 @@ Namespace BusinessEntities
                         ' boxed type from the property, such as Integer against Decimal, always
                         ' counts as changed.
                         If (prop.PropertyType.Name = "Nullable`1") Then
-                            Dim originalHasValue As Boolean = True
                             'Check if original is Nullable and so has no value and the value is also null
-                            If originalHasValue = (original Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
+                            If (original Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
                                 'The original values was set to null, value is null no further checks needed
                             Else
                                 'Original is Changed one of the two cases if false not changed
-                                If originalHasValue = (original Is Nothing) Then
+                                If (original Is Nothing) Then
                                     changed = True
-                                ElseIf originalHasValue = (prop.GetValue(Me) Is Nothing) Then
+                                ElseIf (prop.GetValue(Me) Is Nothing) Then
                                     changed = True
                                 Else
                                     If Not prop.GetValue(Me).Equals(original) Then
@@ -315,14 +309,13 @@ Namespace BusinessEntities
                                 End If
                             End If
                         Else
-                            Dim originalHasValue As Boolean = True
-                            If originalHasValue = (original Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
+                            If (original Is Nothing AndAlso (prop.GetValue(Me) Is Nothing)) Then
                                 'The original values was set to null, value is null no further checks needed
                             Else
                                 'Original is Changed one of the two cases if false not changed
-                                If originalHasValue = (original Is Nothing) Then
+                                If (original Is Nothing) Then
                                     changed = True
-                                ElseIf originalHasValue = (prop.GetValue(Me) Is Nothing) Then
+                                ElseIf (prop.GetValue(Me) Is Nothing) Then
                                     changed = True
                                 Else
                                     If Not prop.GetValue(Me).Equals(original) Then
@@ -348,11 +341,9 @@ Namespace BusinessEntities
         Public Function GetMonthLastDay(ByVal dCurrDate As DateTime) As DateTime
             ' The result is midnight on the last day of the same month, so the time of day is
             ' dropped. Any day in a 30-day month gives day 30.
-            Dim dteICat As DateTime
             Dim intNumDays As Integer
-            dteICat = dCurrDate
-            intNumDays = Date.DaysInMonth(dteICat.Year, dteICat.Month)
-            Return DateSerial(dteICat.Year, dteICat.Month, intNumDays)
+            intNumDays = Date.DaysInMonth(dCurrDate.Year, dCurrDate.Month)
+            Return DateSerial(dCurrDate.Year, dCurrDate.Month, intNumDays)
         End Function
 
         ''' <summary>
@@ -363,11 +354,9 @@ Namespace BusinessEntities
         Public Function GetMonthLastDay(ByVal dCurrDate As DateTimeOffset) As DateTimeOffset
             ' Year and month come from the input's own clock time. The result's offset is the
             ' local time zone's offset for that date, not the input's offset.
-            Dim dteICat As DateTimeOffset
             Dim intNumDays As Integer
-            dteICat = dCurrDate
-            intNumDays = Date.DaysInMonth(dteICat.Year, dteICat.Month)
-            Return CType(DateSerial(dteICat.Year, dteICat.Month, intNumDays), DateTimeOffset)
+            intNumDays = Date.DaysInMonth(dCurrDate.Year, dCurrDate.Month)
+            Return CType(DateSerial(dCurrDate.Year, dCurrDate.Month, intNumDays), DateTimeOffset)
         End Function
 
         ''' <summary>
@@ -397,7 +386,6 @@ Namespace BusinessEntities
                 BMI = Decimal.Round(BMI, 1, MidpointRounding.AwayFromZero)
             End If
 
-            BMI = Decimal.Round(BMI, 1)
             Return BMI
         End Function
 

@@ -261,21 +261,21 @@ Namespace WICExtensions
         <Runtime.CompilerServices.Extension()>
         Public Function NullableDTOConvertAndEquals(ByVal sourceDate As Nullable(Of DateTimeOffset), ByVal compareDate As Nullable(Of DateTimeOffset)) As Boolean
 
-            Dim _sourceDate As Nullable(Of DateTime)
-            Dim _compareDate As Nullable(Of DateTime)
+            Dim sourceUtcDate As Nullable(Of DateTime)
+            Dim compareUtcDate As Nullable(Of DateTime)
 
             If sourceDate.HasValue Then
                 ' Converting to UTC before taking the date can shift the day: 00:30 at +02:00 is
                 ' 22:30 UTC on the day before. A missing input leaves its local empty, and
                 ' NullableEquals counts that as a match only when both are missing.
-                _sourceDate = New Nullable(Of DateTime)(sourceDate.Value.ToUniversalTime().Date)
+                sourceUtcDate = New Nullable(Of DateTime)(sourceDate.Value.ToUniversalTime().Date)
             End If
 
             If compareDate.HasValue Then
-                _compareDate = New Nullable(Of DateTime)(compareDate.Value.ToUniversalTime().Date)
+                compareUtcDate = New Nullable(Of DateTime)(compareDate.Value.ToUniversalTime().Date)
             End If
 
-            Return NullableEquals(_sourceDate, _compareDate)
+            Return NullableEquals(sourceUtcDate, compareUtcDate)
         End Function
 
         ''' <summary>
